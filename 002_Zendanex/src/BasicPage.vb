@@ -15,7 +15,7 @@ Public Class BasicPage
     Public ReadOnly Property style() As DataRow
         Get
             ' Convert.ToInt32 turns a missing session value into 0.
-            Return [Global].getstyle(Convert.ToInt32(Session("style")))
+            Return dlls.sys.[Global].getstyle(Convert.ToInt32(Session("style")))
         End Get
     End Property
     Public ReadOnly Property lang() As Hashtable

@@ -30,6 +30,7 @@ Public Class [Global]
 #Region " 应用程序状态管理 "
 
     Sub Application_Start(ByVal sender As Object, ByVal e As EventArgs)
+        bl.oSet.Items = dlls.sys.SysMemory.oset
         bl.appstart()
         bl.addnewstart()
         dlls.sys.[Global].AppStart()

@@ -116,7 +116,7 @@ Public Class admin_classadd
         ' Example: if neworder is 12, the new category gets orderID 13.
         Dim myorder As Integer = oSet.Items("neworder") + 1
 
-        Dim mycomm As OleDb.OleDbCommand
+        Dim mycomm As OleDbCommand
         Try
             ' The checkboxes become -1 or 0. If cBindNum is not a number or is outside
             ' -32768..32767, CShort throws and the Catch below reports a write error.
@@ -128,7 +128,7 @@ Public Class admin_classadd
             "?," & depth & "," & myorder & ")"
 
             datalist.GetObjconn.Open()
-            mycomm = New OleDb.OleDbCommand(sql, datalist.GetObjconn)
+            mycomm = New OleDbCommand(sql, datalist.GetObjconn)
             ' These are added in placeholder order: class, newsAd, headAd, logo, pPath, cUrl,
             ' typeid.
             mycomm.Parameters.AddWithValue("@class", classname.Text)

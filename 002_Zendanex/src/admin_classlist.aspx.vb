@@ -110,7 +110,7 @@ Public Class admin_classlist
         Try
             mydata.GetObjconn.Open()
 
-            Dim mydelcmd As New OleDb.OleDbCommand(myCategory, mydata.GetObjconn)  '声明一个Command
+            Dim mydelcmd As New OleDbCommand(myCategory, mydata.GetObjconn)  '声明一个Command
             mydelcmd.Parameters.AddWithValue("@classID", classID)
             mydelcmd.ExecuteNonQuery()
             mydata.GetObjconn.Close()
@@ -163,7 +163,7 @@ Public Class admin_classlist
             "WHERE classID=?"
 
             Mymydata.GetObjconn.Open()
-            Dim mycmd As New OleDb.OleDbCommand(myCategory, Mymydata.GetObjconn)  '声明一个Command
+            Dim mycmd As New OleDbCommand(myCategory, Mymydata.GetObjconn)  '声明一个Command
             ' These are added in placeholder order: orderID, class, parentID, cUrl, classID.
             mycmd.Parameters.AddWithValue("@orderID", Name)
             mycmd.Parameters.AddWithValue("@class", publisher)

@@ -65,13 +65,13 @@ Public Class admin_soft
         ' sid.
         delcell = e.Item.Cells(0)
         ddmid = delcell.Text
-        Dim Cmd As System.Data.OleDb.OleDbCommand
+        Dim Cmd As OleDbCommand
         Try
             ' Val keeps only a leading number: "12" gives 12, and text with no leading digits
             ' gives 0. Only a number reaches the SQL.
             Dim strSQL As String = "DELETE FROM download WHERE sid=" & CStr(Val(ddmid))
             mydata.GetObjconn.Open()
-            Cmd = New System.Data.OleDb.OleDbCommand(strSQL, mydata.GetObjconn)
+            Cmd = New OleDbCommand(strSQL, mydata.GetObjconn)
             Cmd.ExecuteNonQuery()
             mydata.GetObjconn.Close()
         Catch ex As Exception

@@ -157,7 +157,7 @@ Public Class admin_softAdd
         Dim sqlstr As String
         Try
             sqlstr = "INSERT INTO download (sname,classid,ssireclass,sbig,stype,spt,syy,simg,sstar,sfrom,scom,smember,sinfo,sadd1,sadd2,sadd3,sadd4,sadd5,s1,s2,s3,s4,s5,memberid,skey,addinfo1,addinfo2,addinfo3,addinfo4,addinfo5) VALUES (?,?,?,?,?,?,?,?,?,?,?,?,?,?,?,?,?,?,?,?,?,?,?,?,?,?,?,?,?,?)"
-            Dim www As New OleDb.OleDbCommand(sqlstr, bl.datalist.GetObjconn)
+            Dim www As New OleDbCommand(sqlstr, bl.datalist.GetObjconn)
             www.Parameters.AddWithValue("@sname", bl.HtmDelFH(Textsname.Text))
             www.Parameters.AddWithValue("@classid", CType(Droclassid.SelectedItem.Value, Int16))
             www.Parameters.AddWithValue("@ssireclass", pid)
@@ -201,7 +201,7 @@ Public Class admin_softAdd
 
         Try
             Dim sql As String = "UPDATE Aclass SET articleNum=? WHERE classID=?"
-            Dim www As New OleDb.OleDbCommand(sql, bl.datalist.GetObjconn)
+            Dim www As New OleDbCommand(sql, bl.datalist.GetObjconn)
             www.Parameters.AddWithValue("@articleNum", bl.ClassNum("num" & Droclassid.SelectedItem.Value))
             www.Parameters.AddWithValue("@classID", CInt(Droclassid.SelectedItem.Value))
             bl.datalist.GetObjconn.Open()

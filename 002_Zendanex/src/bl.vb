@@ -5,7 +5,7 @@ Module bl
     Public oSet As New Settings(AppDomain.CurrentDomain.BaseDirectory & "ZendaNex.config")    '配制信息
 
 
-    Public objConn As New System.Data.OleDb.OleDbConnection(getdataaddress)
+    Public objConn As New OleDbConnection(getdataaddress)
   
     Public mydata As DataRead    '信息样式
 
@@ -454,7 +454,8 @@ Module bl
         Cname.Clear()
         Cparent.Clear()
         '
-        For Each row As DataRow In mlxws.Getsetset.Tables(0).Rows
+        Dim row As DataRow = Nothing
+        For Each row In mlxws.Getsetset.Tables(0).Rows
             ClassNum.Add("num" & row("classID"), row("articleNum"))
             Cparent.Add("cid" & row("classID"), row("parentID"))
             '文章集大类的缓存
@@ -473,7 +474,6 @@ Module bl
         Dim subs As New DataRead
         '------------------------------------------
         Dim col As DataColumn = Nothing
-        Dim row As DataRow = Nothing
         Dim tablec As DataTable
 
         Dim strs As String = "<TABLE height=30 align=center><TBODY><TR><FORM name=myform action=search.aspx method=get><TD align=middle>" & baseset.Items("news_search") & "<SELECT size=1 name=Where>" & _
@@ -484,7 +484,7 @@ Module bl
 
 
         Dim selects As New StringBuilder(strs & "<SELECT size=1 name=cid>" & _
-            "<OPTION value=0 selected>" & baseset.Items("news_search_class") & "</OPTION>")
+            "<OPTION value=0 selected>" & CStr(baseset.Items("news_search_class")) & "</OPTION>")
 
         For i As Int16 = 0 To 20
             With datalist.Getsetset.Tables(0)
@@ -912,7 +912,7 @@ endhere:
 
         num = oSet.Items("newstuijian")
         Subset.Getsetset.Clear()
-        Subset.Sql = "SELECT TOP " & num & " articleid,title,classid,titleimg,imgNews,summary FROM article WHERE headline = 1 ORDER BY articleid DESC"
+        Subset.Sql = "SELECT TOP " & num & " articleid,title,classid,titleimg,imgNews,summary FROM article WHERE headline = True ORDER BY articleid DESC"
         Subset.TableName = "article"
         Subset.Setset()
         Dim nows As Int16 = 0

@@ -44,7 +44,7 @@ Public Class downshow1
         Try
             Dim hits As String = "UPDATE download SET shit=" & softinfo("shit") + 1 & " WHERE sid=" & softinfo("sid")
             ri.GetObjconn.Open()
-            Dim Ocmd As New OleDb.OleDbCommand(hits, ri.GetObjconn)
+            Dim Ocmd As New OleDbCommand(hits, ri.GetObjconn)
             Ocmd.ExecuteNonQuery()
             ri.GetObjconn.Close()
         Catch ex As Exception

@@ -4,20 +4,21 @@ namespace velbero
 	using System.Web;
 	using System.Web.UI.WebControls;
 	using System.Web.UI.HtmlControls;
+	using dlls.sys;
 
 	/// <summary>
 	///		DataForm1 的摘要说明。
 	/// </summary>
 	public class DataForm1 : System.Web.UI.Page
 	{
-		protected System.Data.OleDb.OleDbCommand oleDbSelectCommand1;
-		protected System.Data.OleDb.OleDbConnection oleDbConnection1;
-		protected System.Data.OleDb.OleDbDataAdapter oleDbDataAdapter1;
+		protected OleDbCommand oleDbSelectCommand1;
+		protected OleDbConnection oleDbConnection1;
+		protected OleDbDataAdapter oleDbDataAdapter1;
 		protected onlineuser objonlineuser;
 		protected System.Web.UI.WebControls.Button buttonLoad;
 		protected System.Web.UI.WebControls.DataGrid masterDataGrid;
 		protected dlls.controls.PageCtl PageCtl1;
-		protected System.Data.OleDb.OleDbCommand oleDbInsertCommand1;
+		protected OleDbCommand oleDbInsertCommand1;
 	
 		private void Page_Load(object sender, System.EventArgs e)
 		{
@@ -39,11 +40,11 @@ namespace velbero
 		/// </summary>
 		private void InitializeComponent()
 		{    
-			this.oleDbSelectCommand1 = new System.Data.OleDb.OleDbCommand();
-			this.oleDbConnection1 = new System.Data.OleDb.OleDbConnection();
-			this.oleDbInsertCommand1 = new System.Data.OleDb.OleDbCommand();
-			this.oleDbDataAdapter1 = new System.Data.OleDb.OleDbDataAdapter();
-			this.objonlineuser = new velbero.onlineuser();
+			this.oleDbSelectCommand1 = new OleDbCommand();
+			this.oleDbConnection1 = new OleDbConnection();
+			this.oleDbInsertCommand1 = new OleDbCommand();
+			this.oleDbDataAdapter1 = new OleDbDataAdapter();
+			this.objonlineuser = new onlineuser();
 			((System.ComponentModel.ISupportInitialize)(this.objonlineuser)).BeginInit();
 			this.buttonLoad.Click += new System.EventHandler(this.buttonLoad_Click);
 			// 
@@ -55,32 +56,26 @@ namespace velbero
 			// 
 			// oleDbConnection1
 			// 
-			this.oleDbConnection1.ConnectionString = "Jet OLEDB:Global Partial Bulk Ops=2;Jet OLEDB:Registry Path=;Jet OLEDB:Database " +
-				"Locking Mode=1;Data Source=\"E:\\my webs\\Zendanex\\db\\global.asa\";Jet OLEDB:Engine" +
-				" Type=5;Jet OLEDB:Global Bulk Transactions=1;Provider=\"Microsoft.Jet.OLEDB.4.0" +
-				"\";Jet OLEDB:System database=;Jet OLEDB:SFP=False;persist security info=False;E" +
-				"xtended Properties=;Mode=Share Deny None;Jet OLEDB:Create System Database=False" +
-				";Jet OLEDB:Don\'t Copy Locale on Compact=False;Jet OLEDB:Compact Without Replica " +
-				"Repair=False;User ID=Admin;Jet OLEDB:Encrypt Database=False";
+			this.oleDbConnection1.ConnectionString = SysMemory.SysConnStr;
 			// 
 			// oleDbInsertCommand1
 			// 
 			this.oleDbInsertCommand1.CommandText = @"INSERT INTO online(actCome, actforip, boardid, browser, id, ip, lastimebk, startime, stats, userclass, usergroupid, userhidden, userid, username) VALUES (?, ?, ?, ?, ?, ?, ?, ?, ?, ?, ?, ?, ?, ?)";
 			this.oleDbInsertCommand1.Connection = this.oleDbConnection1;
-			this.oleDbInsertCommand1.Parameters.Add(new System.Data.OleDb.OleDbParameter("actCome", System.Data.OleDb.OleDbType.VarWChar, 50, "actCome"));
-			this.oleDbInsertCommand1.Parameters.Add(new System.Data.OleDb.OleDbParameter("actforip", System.Data.OleDb.OleDbType.VarWChar, 40, "actforip"));
-			this.oleDbInsertCommand1.Parameters.Add(new System.Data.OleDb.OleDbParameter("boardid", System.Data.OleDb.OleDbType.Integer, 0, "boardid"));
-			this.oleDbInsertCommand1.Parameters.Add(new System.Data.OleDb.OleDbParameter("browser", System.Data.OleDb.OleDbType.VarWChar, 250, "browser"));
-			this.oleDbInsertCommand1.Parameters.Add(new System.Data.OleDb.OleDbParameter("id", System.Data.OleDb.OleDbType.Double, 0, "id"));
-			this.oleDbInsertCommand1.Parameters.Add(new System.Data.OleDb.OleDbParameter("ip", System.Data.OleDb.OleDbType.VarWChar, 40, "ip"));
-			this.oleDbInsertCommand1.Parameters.Add(new System.Data.OleDb.OleDbParameter("lastimebk", System.Data.OleDb.OleDbType.Date, 0, "lastimebk"));
-			this.oleDbInsertCommand1.Parameters.Add(new System.Data.OleDb.OleDbParameter("startime", System.Data.OleDb.OleDbType.Date, 0, "startime"));
-			this.oleDbInsertCommand1.Parameters.Add(new System.Data.OleDb.OleDbParameter("stats", System.Data.OleDb.OleDbType.VarWChar, 250, "stats"));
-			this.oleDbInsertCommand1.Parameters.Add(new System.Data.OleDb.OleDbParameter("userclass", System.Data.OleDb.OleDbType.VarWChar, 20, "userclass"));
-			this.oleDbInsertCommand1.Parameters.Add(new System.Data.OleDb.OleDbParameter("usergroupid", System.Data.OleDb.OleDbType.Integer, 0, "usergroupid"));
-			this.oleDbInsertCommand1.Parameters.Add(new System.Data.OleDb.OleDbParameter("userhidden", System.Data.OleDb.OleDbType.Integer, 0, "userhidden"));
-			this.oleDbInsertCommand1.Parameters.Add(new System.Data.OleDb.OleDbParameter("userid", System.Data.OleDb.OleDbType.Integer, 0, "userid"));
-			this.oleDbInsertCommand1.Parameters.Add(new System.Data.OleDb.OleDbParameter("username", System.Data.OleDb.OleDbType.VarWChar, 50, "username"));
+			this.oleDbInsertCommand1.Parameters.Add(new OleDbParameter("actCome", OleDbType.VarWChar, 50, "actCome"));
+			this.oleDbInsertCommand1.Parameters.Add(new OleDbParameter("actforip", OleDbType.VarWChar, 40, "actforip"));
+			this.oleDbInsertCommand1.Parameters.Add(new OleDbParameter("boardid", OleDbType.Integer, 0, "boardid"));
+			this.oleDbInsertCommand1.Parameters.Add(new OleDbParameter("browser", OleDbType.VarWChar, 250, "browser"));
+			this.oleDbInsertCommand1.Parameters.Add(new OleDbParameter("id", OleDbType.Double, 0, "id"));
+			this.oleDbInsertCommand1.Parameters.Add(new OleDbParameter("ip", OleDbType.VarWChar, 40, "ip"));
+			this.oleDbInsertCommand1.Parameters.Add(new OleDbParameter("lastimebk", OleDbType.Date, 0, "lastimebk"));
+			this.oleDbInsertCommand1.Parameters.Add(new OleDbParameter("startime", OleDbType.Date, 0, "startime"));
+			this.oleDbInsertCommand1.Parameters.Add(new OleDbParameter("stats", OleDbType.VarWChar, 250, "stats"));
+			this.oleDbInsertCommand1.Parameters.Add(new OleDbParameter("userclass", OleDbType.VarWChar, 20, "userclass"));
+			this.oleDbInsertCommand1.Parameters.Add(new OleDbParameter("usergroupid", OleDbType.Integer, 0, "usergroupid"));
+			this.oleDbInsertCommand1.Parameters.Add(new OleDbParameter("userhidden", OleDbType.Integer, 0, "userhidden"));
+			this.oleDbInsertCommand1.Parameters.Add(new OleDbParameter("userid", OleDbType.Integer, 0, "userid"));
+			this.oleDbInsertCommand1.Parameters.Add(new OleDbParameter("username", OleDbType.VarWChar, 50, "username"));
 			// 
 			// oleDbDataAdapter1
 			// 

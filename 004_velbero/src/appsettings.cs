@@ -17,7 +17,7 @@ namespace velbero
         }
         public static dlls.sys.settings oset = new dlls.sys.settings(System.AppDomain.CurrentDomain.BaseDirectory  + "ZendaNex.config");
         public static dlls.sys.settings sysdata = new dlls.sys.settings(System.AppDomain.CurrentDomain.BaseDirectory  + "ZendaNex_bbs.config");
-        public static OleDbConnection objconn = new OleDbConnection();
+        public static OleDbConnection objconn = new OleDbConnection(dlls.sys.SysMemory.SysConnStr);
         public static System.Data.DataSet boardtype = dlls.sys.SysMemory.BbsBoardtype;
         public static dlls.sys.dataread boardlist = dlls.sys.SysMemory.BbsBoardlist;
     }

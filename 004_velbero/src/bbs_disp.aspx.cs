@@ -5,7 +5,7 @@ using System.Web.SessionState;
 using System.Web.UI;
 using System.Web.UI.WebControls;
 using System.Web.UI.HtmlControls;
-using velbero.dlls.bbs;
+using dlls.bbs;
 
 namespace velbero
 {

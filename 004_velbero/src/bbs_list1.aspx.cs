@@ -6,8 +6,8 @@ using System.Web.SessionState;
 using System.Web.UI;
 using System.Web.UI.WebControls;
 using System.Web.UI.HtmlControls;
-using velbero.dlls.sys;
-using velbero.dlls.bbs;
+using dlls.sys;
+using dlls.bbs;
 
 namespace velbero
 {

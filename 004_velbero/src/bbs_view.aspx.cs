@@ -2,9 +2,8 @@ using System;
 using System.Data;
 using System.Web.UI;
 using System.Web.UI.WebControls;
-using velbero.dlls.sys;
-using NetReusables;
-using velbero.dlls.bbs;
+using dlls.sys;
+using dlls.bbs;
 
 
 namespace velbero

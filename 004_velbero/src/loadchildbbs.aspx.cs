@@ -32,9 +32,9 @@ namespace velbero
 			{
 				dlls.sys.CDatabase.OpenConnect();
 				string str = "select Top 10 [Body] from [bbs_bbs1] where RootID="+topicID;
-				System.Data.OleDb.OleDbCommand cmd = 
-					new System.Data.OleDb.OleDbCommand(str,dlls.sys.CDatabase.Connect);
-				System.Data.OleDb.OleDbDataReader dr = cmd.ExecuteReader();
+				OleDbCommand cmd = 
+					new OleDbCommand(str,dlls.sys.CDatabase.Connect);
+				OleDbDataReader dr = cmd.ExecuteReader();
 				string t = "";
 				if(dr.Read())
 				{

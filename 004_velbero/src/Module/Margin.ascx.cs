@@ -1,7 +1,7 @@
 using System;
 using System.Data;
 using System.Web.UI.WebControls;
-using velbero.dlls.bbs;
+using dlls.bbs;
 
 namespace velbero.Module
 {

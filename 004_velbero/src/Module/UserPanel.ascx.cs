@@ -1,5 +1,5 @@
 using System;
-using velbero.dlls.bbs;
+using dlls.bbs;
 
 namespace velbero.Module
 {
