@@ -25,6 +25,7 @@ namespace SiteHost
 		{
 			work = Path.Combine(Path.GetTempPath(), "zdx-" + Guid.NewGuid().ToString("N"));
 			Folder = Path.Combine(work, "site");
+			Directory.CreateDirectory(work);
 			Run("cp", "-rL", Path.Combine(Root, "002_Zendanex/src"), Folder);
 			File.Delete(Path.Combine(Folder, "db/global.asa"));
 			Port = FreePort();
@@ -38,6 +39,21 @@ namespace SiteHost
 					Thread.Sleep(1000);
 				}
 			}
+		}
+
+		/// <summary>
+		/// Lays ZendaNex.config and a fresh db/global.asa (from db/global.sql) into the test's own base
+		/// directory, where the site's and the library's data classes look for them.
+		/// </summary>
+		public static void PrepareBaseDirectory()
+		{
+			string dir = AppDomain.CurrentDomain.BaseDirectory, src = Path.Combine(Root, "002_Zendanex/src");
+			File.Copy(Path.Combine(src, "ZendaNex.config"), Path.Combine(dir, "ZendaNex.config"), true);
+			Directory.CreateDirectory(Path.Combine(dir, "db"));
+			File.Delete(Path.Combine(dir, "db/global.asa"));
+			var psi = new ProcessStartInfo("sh", "-c 'sqlite3 db/global.asa < \"" + src + "/db/global.sql\"'")
+			{ UseShellExecute = false, WorkingDirectory = dir };
+			using (var p = Process.Start(psi)) p.WaitForExit();
 		}
 
 		public string Url(string path) { return "http://127.0.0.1:" + Port + "/" + path; }
