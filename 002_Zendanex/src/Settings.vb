@@ -11,7 +11,7 @@ Public Class Settings
         FileName = AppDomain.CurrentDomain.BaseDirectory & "ZendaNex.config"
     End Sub
     Sub New(ByVal filename As String)
-        FileName = filename
+        Me.FileName = filename
     End Sub
     Sub New(ByVal filename As String, ByVal lang As String)
         ' This must be set before FileNameCtrl, because that setter loads the section named by

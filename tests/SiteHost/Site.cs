@@ -47,12 +47,13 @@ namespace SiteHost
 		/// </summary>
 		public static void PrepareBaseDirectory()
 		{
+			// Joined the way the code joins them: the base directory and the file name, as strings.
 			string dir = AppDomain.CurrentDomain.BaseDirectory, src = Path.Combine(Root, "002_Zendanex/src");
-			File.Copy(Path.Combine(src, "ZendaNex.config"), Path.Combine(dir, "ZendaNex.config"), true);
-			Directory.CreateDirectory(Path.Combine(dir, "db"));
-			File.Delete(Path.Combine(dir, "db/global.asa"));
-			var psi = new ProcessStartInfo("sh", "-c 'sqlite3 db/global.asa < \"" + src + "/db/global.sql\"'")
-			{ UseShellExecute = false, WorkingDirectory = dir };
+			File.Copy(Path.Combine(src, "ZendaNex.config"), dir + "ZendaNex.config", true);
+			Directory.CreateDirectory(dir + "db");
+			File.Delete(dir + "db/global.asa");
+			var psi = new ProcessStartInfo("sh", "-c 'sqlite3 \"" + dir + "db/global.asa\" < \"" + src + "/db/global.sql\"'")
+			{ UseShellExecute = false };
 			using (var p = Process.Start(psi)) p.WaitForExit();
 		}
 
