@@ -34,5 +34,6 @@ Public Class BasicPage
         Else
             Me.Session("logined") = False
         End If
+        MyBase.OnInit(e)
     End Sub
 End Class

@@ -46,7 +46,7 @@ Public Class search
         Dim first As Integer
         ' Page count for the pager, e.g. 45 hits at a page size of 20 gives 45 \ 20 + 1 = 3 pages,
         ' and 40 hits gives 2.
-        If itemcounts Mod pagesize = 0 Or itemcounts < pagesize Then
+        If itemcounts Mod pagesize = 0 Then
             first = itemcounts / pagesize
         Else
             first = itemcounts \ pagesize + 1
@@ -121,7 +121,7 @@ Public Class softsearch
         pagesize = bl.oSet.Items("downpagesize") * 2
         pages = CInt(Request.QueryString("page"))
         Dim first As Integer
-        If itemcounts Mod pagesize = 0 Or itemcounts < pagesize Then
+        If itemcounts Mod pagesize = 0 Then
             first = itemcounts / pagesize
         Else
             first = itemcounts \ pagesize + 1

@@ -150,31 +150,31 @@ br1:
     '-----------------------点击下载软件-----------------------
     Private Sub dz1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles dz1.Click
         If softinfo("s1") = True Then '判断是本站
-            Response.Redirect("../" & myConst("softml") & "/" & softinfo("sadd1"))
+            Response.Redirect("~/" & myConst("softml") & "/" & softinfo("sadd1"))
         Else : Response.Redirect(softinfo("sadd1")) '非本站下载直接连接地址
         End If
     End Sub
     Private Sub dz2_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles dz2.Click
         If softinfo("s2") = True Then '判断是本站
-            Response.Redirect("../" & myConst("softml") & "/" & softinfo("sadd2"))
+            Response.Redirect("~/" & myConst("softml") & "/" & softinfo("sadd2"))
         Else : Response.Redirect(softinfo("sadd2")) '非本站下载
         End If
     End Sub
     Private Sub dz3_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles dz3.Click
         If softinfo("s3") = True Then '---判断是本站
-            Response.Redirect("../" & myConst("softml") & "/" & softinfo("sadd3"))
+            Response.Redirect("~/" & myConst("softml") & "/" & softinfo("sadd3"))
         Else : Response.Redirect(softinfo("sadd3")) '非本站下载
         End If
     End Sub
     Private Sub dz4_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles dz4.Click
         If softinfo("s4") = True Then '判断是本站
-            Response.Redirect("../" & myConst("softml") & "/" & softinfo("sadd4"))
+            Response.Redirect("~/" & myConst("softml") & "/" & softinfo("sadd4"))
         Else : Response.Redirect(softinfo("sadd4")) '非本站下载
         End If
     End Sub
     Private Sub dz5_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles dz5.Click
         If softinfo("s5") = True Then '判断是本站
-            Response.Redirect("../" & myConst("softml") & "/" & softinfo("sadd5"))
+            Response.Redirect("~/" & myConst("softml") & "/" & softinfo("sadd5"))
         Else : Response.Redirect(softinfo("sadd5")) '非本站下载
         End If
     End Sub

@@ -32,7 +32,7 @@ Public Class imgnewslist
         Dim downpagesize As Integer = bl.oSet.Items("downpagesize")
         Dim currentpage As Integer = Request.QueryString("page")
         Dim startidlist As Integer
-        If rowcount Mod downpagesize = 0 Or rowcount < downpagesize Then
+        If rowcount Mod downpagesize = 0 Then
             pagecount = rowcount / downpagesize
         Else
             pagecount = rowcount \ downpagesize + 1

@@ -38,7 +38,7 @@ Public Class list
         Dim pagesize As Integer = bl.oSet.Items("downpagesize")
 
         Dim page As Integer = CInt(Request.QueryString("page"))
-        If alldatanum Mod pagesize = 0 Or alldatanum < pagesize Then
+        If alldatanum Mod pagesize = 0 Then
             pages = alldatanum / pagesize
         Else
             pages = alldatanum \ pagesize + 1

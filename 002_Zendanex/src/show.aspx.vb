@@ -168,9 +168,9 @@ Public Class show
 
             Else
                 If page = mactNext.Count Then
-                    Return count.Substring(mactNext(mactNext.Count - 1).Index + 12)
+                    Return count.Substring(mactNext(mactNext.Count - 1).Index + mactNext(mactNext.Count - 1).Length)
                 Else
-                    Return count.Substring(mactNext(page - 1).Index + 12, mactNext(page).Index - (mactNext(page - 1).Index + 12))
+                    Return count.Substring(mactNext(page - 1).Index + mactNext(page - 1).Length, mactNext(page).Index - (mactNext(page - 1).Index + mactNext(page - 1).Length))
                 End If
             End If
         Catch ex As Exception
