@@ -24,7 +24,7 @@ Public Class Frmmain
     Dim myadd As resadd.resadd
 
     Private Sub Menuexit_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Menuexit.Click
-
+        Me.Close()
     End Sub
     ''' <summary>
     ''' Holds up to ten saved server addresses under keys "add1" to "add10", plus the last used one

@@ -6,7 +6,7 @@ Imports System.Web
 Imports System.Web.Services
 Imports System.Web.Services.Protocols
 
-<WebService(Namespace:="http://webservice.example/Zendanex/resadd")> _
+<WebService(Namespace:="http://zendanex.example/Zendanex/resadd")> _
 Public Class resadd
     Inherits System.Web.Services.WebService
 
@@ -61,11 +61,14 @@ Public Class resadd
             addRead.SetInsertStr("writer", newszz, True)
             addRead.SetInsertStr("writefrom", newsly, True)
             If newstp <> vbNullString Then addRead.SetInsertStr("titleimg", newstp, True)
+            addRead.SetInsertStr("headline", CStr(newstj), False)
             addRead.SetInsertStr("summary", newsjj, True)
             addRead.SetInsertStr("content", newszw, True)
             addRead.SetInsertEnd()
             If addRead.RunNow("INSERT INTO article(" & addRead.GetInsertStr(True) & ") VALUES (" & addRead.GetInsertStr(False) & ")") Then
                 bl.addnewstart()
+                bl.FPage("page" & Val(newslb)) = Nothing
+                bl.ClassHot("hot" & Val(newslb)) = Nothing
                 Return True
             Else
                 Return False
@@ -85,7 +88,7 @@ Public Class resadd
     End Function
 
     Public Function userlogin(ByVal username As String, ByVal userpwd As String) As Boolean
-        Return True
+        Return Not bl.yzadmin(username, bl.EncryptPassword(userpwd, "md5")) Is Nothing
     End Function
 
 End Class

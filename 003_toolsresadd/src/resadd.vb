@@ -8,7 +8,7 @@ Imports System.Xml.Serialization
 ''' </summary>
 <System.Diagnostics.DebuggerStepThroughAttribute(), _
  System.ComponentModel.DesignerCategoryAttribute("code"), _
- System.Web.Services.WebServiceBindingAttribute(Name:="resaddSoap", [Namespace]:="http://zendanex.net/Zendanex/resadd")> _
+ System.Web.Services.WebServiceBindingAttribute(Name:="resaddSoap", [Namespace]:="http://zendanex.example/Zendanex/resadd")> _
 Public Class resadd
     Inherits System.Web.Services.Protocols.SoapHttpClientProtocol
 
@@ -19,7 +19,7 @@ Public Class resadd
         Me.Url = "http://localhost/zendanex/service/resadd.asmx"
     End Sub
 
-    <System.Web.Services.Protocols.SoapDocumentMethodAttribute("http://zendanex.net/Zendanex/resadd/AddNews", RequestNamespace:="http://zendanex.net/Zendanex/resadd", ResponseNamespace:="http://zendanex.net/Zendanex/resadd", Use:=System.Web.Services.Description.SoapBindingUse.Literal, ParameterStyle:=System.Web.Services.Protocols.SoapParameterStyle.Wrapped)> _
+    <System.Web.Services.Protocols.SoapDocumentMethodAttribute("http://zendanex.example/Zendanex/resadd/AddNews", RequestNamespace:="http://zendanex.example/Zendanex/resadd", ResponseNamespace:="http://zendanex.example/Zendanex/resadd", Use:=System.Web.Services.Description.SoapBindingUse.Literal, ParameterStyle:=System.Web.Services.Protocols.SoapParameterStyle.Wrapped)> _
     Public Function AddNews(ByVal adminuser As String, ByVal adminpwd As String, ByVal newslb As String, ByVal newsbt As String, ByVal newstj As Boolean, ByVal newstp As String, ByVal newszw As String, ByVal newsjj As String, ByVal newsxg As String, ByVal newszz As String, ByVal newsly As String) As Boolean
         ' Invoke maps the array by position onto this method's parameters to build the wrapped
         ' request, so the order must match the signature exactly.
@@ -39,7 +39,7 @@ Public Class resadd
         Return CType(results(0), Boolean)
     End Function
 
-    <System.Web.Services.Protocols.SoapDocumentMethodAttribute("http://zendanex.net/Zendanex/resadd/Getnewstypelist", RequestNamespace:="http://zendanex.net/Zendanex/resadd", ResponseNamespace:="http://zendanex.net/Zendanex/resadd", Use:=System.Web.Services.Description.SoapBindingUse.Literal, ParameterStyle:=System.Web.Services.Protocols.SoapParameterStyle.Wrapped)> _
+    <System.Web.Services.Protocols.SoapDocumentMethodAttribute("http://zendanex.example/Zendanex/resadd/Getnewstypelist", RequestNamespace:="http://zendanex.example/Zendanex/resadd", ResponseNamespace:="http://zendanex.example/Zendanex/resadd", Use:=System.Web.Services.Description.SoapBindingUse.Literal, ParameterStyle:=System.Web.Services.Protocols.SoapParameterStyle.Wrapped)> _
     Public Function Getnewstypelist() As System.Data.DataSet
         ' New Object(-1) {} is an empty array, because the service method takes no parameters.
         Dim results() As Object = Me.Invoke("Getnewstypelist", New Object(-1) {})

@@ -1,0 +1,85 @@
+''' <summary>
+''' The desktop tool's SOAP proxy and the client library's example against the started site's
+''' service/resadd.asmx.
+''' </summary>
+Public Class ToolTests
+    Implements IClassFixture(Of Site)
+
+    Private ReadOnly site As Site
+
+    Public Sub New(ByVal site As Site)
+        Me.site = site
+    End Sub
+
+    Private Function Proxy() As tools.resadd.resadd
+        Dim p As New tools.resadd.resadd
+        p.Url = site.Url("service/resadd.asmx")
+        Return p
+    End Function
+
+    Private Function Headlines(ByVal b As Browser) As String
+        Dim html As String = b.Get("default.aspx")
+        html = html.Substring(html.IndexOf("<div id=""headline"">"))
+        Return html.Substring(0, html.IndexOf("</div>"))
+    End Function
+
+    <Fact>
+    Public Sub ProxyListsTopCategoriesAndPostsARecommendedArticleThatListAndHeadlinesShow()
+        Dim ids As New List(Of Integer)
+        For Each row As DataRow In Proxy().Getnewstypelist().Tables(0).Rows
+            ids.Add(row("classID"))
+        Next
+        Assert.Equal(New Integer() {4, 5, 2, 3}, ids.ToArray())
+        Using b As New Browser(site)
+            Assert.DoesNotContain("Tool article", b.Get("list.aspx?cid=5"))
+            Assert.True(Proxy().AddNews("admin", "admin888", "5", "Tool article", True, "", "Tool body", "Tool summary", "tool", "Tool writer", "Tool source"))
+            Assert.Contains("Tool article", b.Get("list.aspx?cid=5"))
+            Assert.Contains("Tool article", Headlines(b))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub WrongPasswordPostsNothing()
+        Assert.False(Proxy().AddNews("admin", "admin889", "5", "Refused article", False, "", "x", "x", "x", "x", "x"))
+        Using b As New Browser(site)
+            Assert.DoesNotContain("Refused article", b.Get("list.aspx?cid=5"))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub ExampleListsCategoriesAndAddsItsArticle()
+        Dim config As String = New DirectoryInfo(AppDomain.CurrentDomain.BaseDirectory).Parent.Name
+        Dim exe As String = Path.Combine(Site.Root, "003_toolsresadd/example/bin", config, "net48/example.exe")
+        Dim psi As New Diagnostics.ProcessStartInfo("mono", """" & exe & """ " & site.Url("service/resadd.asmx") & " admin admin888")
+        psi.UseShellExecute = False
+        psi.RedirectStandardOutput = True
+        Using p As Diagnostics.Process = Diagnostics.Process.Start(psi)
+            Dim output As String = p.StandardOutput.ReadToEnd()
+            p.WaitForExit()
+            Assert.Equal(0, p.ExitCode)
+            Assert.Contains("Added ""Example article"" to category 4", output)
+        End Using
+        Using b As New Browser(site)
+            Assert.Contains("Example article", b.Get("list.aspx?cid=4"))
+        End Using
+    End Sub
+End Class
+
+''' <summary>The tool's Settings file, where File > Open server keeps the server addresses.</summary>
+Public Class ToolSettingsTests
+    <Fact>
+    Public Sub SavedAddressesAreReadBackFromTheFile()
+        Dim file As String = Path.GetTempFileName()
+        Try
+            Dim saved As New tools.Settings(file)
+            saved.Items("add1") = "http://a.example/service/resadd.asmx"
+            saved.Items("add") = "http://127.0.0.1:8140/service/resadd.asmx"
+            saved.SaveDom()
+            Dim read As New tools.Settings(file)
+            Assert.Equal("http://a.example/service/resadd.asmx", read.Items("add1"))
+            Assert.Equal("http://127.0.0.1:8140/service/resadd.asmx", read.Items("add"))
+        Finally
+            IO.File.Delete(file)
+        End Try
+    End Sub
+End Class
