@@ -90,7 +90,7 @@ Public Class [Global]
 		bl.pagespan = System.DateTime.Now
 	End Sub
 
-    Private Sub Global_AcquireRequestState(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.AcquireRequestState
+    Private Sub Global_AcquireRequestState(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.PostAcquireRequestState
         Try
             If Request.QueryString("style") <> "" Then
                 Session("style") = Request.QueryString("style")

@@ -116,10 +116,10 @@ Public Class GuestBook
         Dim lycount As Integer = bl.lytemp.Getsetset.Tables("guest").Rows.Count '总数
         Dim pageSize As Integer = 10 ' 每页显示多少
         nowpage = Request.QueryString("page")
-        If (lycount Mod pageSize) = 0 Or lycount < pageSize Then
-            pagecount = lycount / pageSize
+        If (lycount Mod pageSize) = 0 Then
+            pagecount = lycount \ pageSize
         Else
-            pagecount = lycount / pageSize + 1
+            pagecount = lycount \ pageSize + 1
         End If
 
         '取得查询起点

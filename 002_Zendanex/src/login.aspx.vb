@@ -51,7 +51,12 @@ Public Class login
                     Case Else
                         Keep = 0
                 End Select
-                Return dlls.sys.CUser.login(PassPort, PassWord, Keep)
+                If Not dlls.sys.CUser.login(PassPort, PassWord, Keep) Then Return False
+                Dim row As DataRow = bl.yzUser(PassPort, bl.EncryptPassword(PassWord, "md5")).Tables(0).Rows(0)
+                For Each col As String In New String() {"name", "male", "qq", "msn", "icq", "email", "homepage"}
+                    Session(col) = row(col)
+                Next
+                Return True
 
             Else
                 Return dlls.sys.CUser.Logined

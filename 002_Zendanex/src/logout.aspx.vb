@@ -18,7 +18,7 @@ Public Class logout
     Private Sub Page_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         'Put user code to initialize the page here
         Session.Clear()
-        Dim cp As New HttpCookie("username")
+        Dim cp As New HttpCookie("zendanex")
         cp.Expires = Now()
         Response.Cookies.Add(cp)
         Response.Redirect("default.aspx")

@@ -91,7 +91,7 @@ Public Class reg
         End If
         If Textyear.Text = "" Then
         Else
-            oDataRead.SetInsertStr("birthday", Val(Textyear.Text) & "-" & Dromon.SelectedItem.Value & "-" & Droday.SelectedItem.Value, False)
+            oDataRead.SetInsertStr("birthday", "#" & Val(Textyear.Text) & "-" & Dromon.SelectedItem.Value & "-" & Droday.SelectedItem.Value & "#", False)
         End If
         oDataRead.SetInsertStr("realname", Textname.Text, True)
         oDataRead.SetInsertStr("country", Textcountry.Text, True)

@@ -19,7 +19,7 @@ namespace dlls.sys
 				string result = "";
 				for (int i = 0; i < byteStr.Length; i++)
 				{
-					result+=string.Format("{0:x}",byteStr[i]);
+					result+=string.Format("{0:x2}",byteStr[i]);
 				}
 			return result;
 		}

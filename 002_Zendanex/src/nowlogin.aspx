@@ -1,0 +1,11 @@
+<%@ Page Language="VB" AutoEventWireup="false" Inherits="Zendanex.nowlogin" %>
+<html>
+<head><meta charset="utf-8"><title><%= myConst("sitename") %> - 会员登录</title></head>
+<body>
+<% toolbar() %>
+<div class="tdbg-dark"><img src="<%= style("PicBullet") %>"> 会员登录</div>
+<form method="post" action="login.aspx">
+用户名: <input name="memberName"> 密码: <input type="password" name="memberPass">
+<select name="keepLogin"><option value="">不保存</option><option value="day">一天</option><option value="week">一周</option><option value="month">一月</option><option value="year">一年</option></select>
+<input type="submit" value="登录"> <a href="memberreg.aspx">注册</a>
+</form>
