@@ -143,7 +143,7 @@ Public Class admin_classlist
         myTextBox = CType(CType(e.Item, System.Web.UI.WebControls.TableRow).Cells(1).Controls(1), System.Web.UI.WebControls.TextBox) 'TextBox
         Dim Name As String = myTextBox.Text
         myTextBox = CType(CType(e.Item, System.Web.UI.WebControls.TableRow).Cells(2).Controls(0), System.Web.UI.WebControls.TextBox) 'TextBox
-        Dim publisher As String = myTextBox.Text
+        Dim publisher As String = myTextBox.Text.Replace("&nbsp;&nbsp;&nbsp;&nbsp;├", "")
         myTextBox = CType(CType(e.Item, System.Web.UI.WebControls.TableRow).Cells(4).Controls(0), System.Web.UI.WebControls.TextBox) 'TextBox
         Dim chinesename As String = myTextBox.Text
         myTextBox = CType(CType(e.Item, System.Web.UI.WebControls.TableRow).Cells(3).Controls(1), System.Web.UI.WebControls.TextBox) 'TextBox

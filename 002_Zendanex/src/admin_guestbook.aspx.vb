@@ -96,6 +96,7 @@ Public Class admin_guestbook
             Response.Write("留言审核失败！" & sset.ErrorMsg)
             Exit Sub
         End If
+        lytemp.Getsetset.Clear()
         lytemp.Setset()
     End Sub
 
@@ -104,6 +105,7 @@ Public Class admin_guestbook
             Response.Write("留言取消失败！" & sset.ErrorMsg)
             Exit Sub
         End If
+        lytemp.Getsetset.Clear()
         lytemp.Setset()
     End Sub
 
@@ -112,6 +114,7 @@ Public Class admin_guestbook
             Response.Write("留言删除失败！" & sset.ErrorMsg)
             Exit Sub
         End If
+        lytemp.Getsetset.Clear()
         lytemp.Setset()
     End Sub
 
@@ -123,8 +126,8 @@ Public Class admin_guestbook
         Else
             gname = Session("admin_username")
         End If
-        If Not sset.RunNow("UPDATE guest SET GuestReply=" & SqlStr(Request.Form("GuestContent")) & ", GuestReplyAdmin=" & SqlStr(gname) & " WHERE GuestId=" & SafeId(Request.QueryString("id"))) Then
-            guestinfo = "＃ 留言失败: " & datalist.ErrorMsg
+        If Not sset.RunNow("UPDATE guest SET GuestReply=" & SqlStr(Request.Form("GuestContent")) & ", GuestReplyAdmin=" & SqlStr(gname) & ", GuestReplyDatetime=Now() WHERE GuestId=" & SafeId(Request.QueryString("id"))) Then
+            guestinfo = "＃ 留言失败: " & sset.ErrorMsg
         Else
             guestinfo = "＃ 添加留言成功!<br>"
         End If

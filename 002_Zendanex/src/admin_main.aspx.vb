@@ -29,8 +29,8 @@ Public Class admin_main
         myDL.DataSource = getdata.Getsetset
         myDL.DataBind()
 
-        SysInfo.Text = "欢迎你的到来,你发表了" & Session("adminaddnum") & "篇文章"
-        If Session("adminflag") = 1 Then
+        SysInfo.Text = "欢迎你的到来,你发表了" & Session("admin_addnum") & "篇文章"
+        If Session("admin_flag") = 1 Then
             SysInfo.Text &= "你拥有最高的管理权限!"
         Else
             SysInfo.Text &= "你只能添加新闻!"

@@ -1,7 +1,7 @@
 // Stand-in for the Jet OLE DB provider (System.Data.OleDb) over SQLite.
 // Jet's part of the SQL, rewritten for SQLite outside 'string literals' and [names]:
 // SELECT TOP n -> LIMIT n at the end; True/Yes -> -1, False/No -> 0; #date# -> 'yyyy-MM-dd
-// HH:mm:ss'; @@identity -> the connection's last AutoNumber; @name markers -> ? (all bound
+// HH:mm:ss'; Now() -> the local time; @@identity -> the connection's last AutoNumber; @name markers -> ? (all bound
 // by position); + between two operands neither of which is a number -> || (text).
 using System;
 using System.Collections.Generic;
@@ -44,6 +44,11 @@ internal static class JetSql
                 tokens[words[k]] = "-1";
             else if (upper == "FALSE" || upper == "NO")
                 tokens[words[k]] = "0";
+            else if (upper == "NOW" && k + 2 < words.Count && tokens[words[k + 1]] == "(" && tokens[words[k + 2]] == ")")
+            {
+                tokens[words[k]] = "datetime('now','localtime')";
+                tokens[words[k + 1]] = tokens[words[k + 2]] = "";
+            }
             else if (upper == "@@IDENTITY")
                 tokens[words[k]] = identity.ToString(CultureInfo.InvariantCulture);
             else if (token[0] == '@')
