@@ -55,12 +55,12 @@ namespace velbero
 			if(iID == 0)
 				NexUrl = "#";
 			else
-				NexUrl = string.Format("bbsview.aspx?margin_id={0}&topic_id={1}",MarginID,iID);
+				NexUrl = string.Format("bbs_view.aspx?board_id={0}&topic_id={1}",MarginID,iID);
 			iID = topic.GetPreviousID(iTopicID);
 			if(iID == 0)
 				PreUrl = "#";
 			else
-				PreUrl = string.Format("bbsview.aspx?margin_id={0}&topic_id={1}",MarginID,iID);
+				PreUrl = string.Format("bbs_view.aspx?board_id={0}&topic_id={1}",MarginID,iID);
 			
 			OUL.Position = iMarginID;
 			OUL.StatsDescription = TopicTitle;
@@ -195,7 +195,7 @@ SetUpdate();
 			if( value < 7000 ) return "pic/star/level8.gif";
 			if( value < 8000 ) return "pic/star/level9.gif";
 			if( value > 9999 ) return "pic/star/level10.gif";
-			return "pic/star/level1.gif";
+			return "pic/star/level10.gif";
 		}
 
 		//用户图片的显示
@@ -229,6 +229,7 @@ SetUpdate();
 		private void InitializeComponent()
 		{    
 			this.btnOK.Click += new System.EventHandler(this.btnOK_Click);
+			this.lnkGoLast.Click += new System.EventHandler(this.lnkGoLast_Click);
 			this.Load += new System.EventHandler(this.Page_Load);
 		}
 		#endregion
@@ -256,6 +257,7 @@ SetUpdate();
 				CUserLocator uLoc = new CUserLocator();
 				uLoc.IncArticleCnt(usr.ID);
 				uLoc = null;
+				SetDataView(iMarginID,bbs.TopicID);
 			} 
 			else 
 			{

@@ -36,7 +36,7 @@ namespace velbero
 					new OleDbCommand(str,dlls.sys.CDatabase.Connect);
 				OleDbDataReader dr = cmd.ExecuteReader();
 				string t = "";
-				if(dr.Read())
+				if(dr.HasRows)
 				{
 					while(dr.Read())
 					{

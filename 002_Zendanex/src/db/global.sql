@@ -230,8 +230,8 @@ CREATE TABLE bbs_topic (
     isvote        BOOLEAN NOT NULL DEFAULT 0
 );
 
--- Posts. RootID = topic (loadchildbbs); ParentID = topic as well, because
--- CBBSLocator.GetBBSFromTopic selects a topic's posts by ParentID. postuserid = member.id.
+-- Posts. RootID = topic (CBBSLocator writes and lists by it, loadchildbbs reads it);
+-- ParentID = topic as well in these rows. postuserid = member.id.
 CREATE TABLE bbs_bbs1 (
     AnnounceID   INTEGER PRIMARY KEY AUTOINCREMENT,
     ParentID     INTEGER NOT NULL DEFAULT 0,

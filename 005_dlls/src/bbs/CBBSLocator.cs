@@ -52,7 +52,7 @@ namespace dlls.bbs
 			DataSet ret = new DataSet();
 			try
 			{
-				string strSql = string.Format("select * from {0} where ParentID={1} order by [AnnounceID] asc", this.MasterTable, topicID);
+				string strSql = string.Format("select * from {0} where RootID={1} order by [AnnounceID] asc", this.MasterTable, topicID);
 				OleDbDataAdapter odda = new OleDbDataAdapter(strSql, CDatabase.conn);
 				odda.Fill(ret, intbegin, perPage, "bbs");
 

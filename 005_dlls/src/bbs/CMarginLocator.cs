@@ -42,7 +42,7 @@ namespace dlls.bbs
 				OleDbDataAdapter odda = new OleDbDataAdapter(strSql, CDatabase.Connect);
 				odda.Fill(ret, "ParentMargin");
 
-				strSql = string.Format("select * from {0} where ParentID in ({1})", MasterTable, CDatabase.GetIDString(ret.Tables["ParentMargin"]));
+				strSql = string.Format("select * from {0} where ParentID in ({1})", MasterTable, CDatabase.GetIntFieldValueString(ret.Tables["ParentMargin"], "boardid"));
 				odda.SelectCommand.CommandText = strSql;
 				odda.Fill(ret, "ChildrenMargin");
 				ret.Relations.Add("Children", ret.Tables["ParentMargin"].Columns["boardid"], ret.Tables["ChildrenMargin"].Columns["ParentID"]);

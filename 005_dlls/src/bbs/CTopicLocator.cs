@@ -59,6 +59,7 @@ namespace dlls.bbs
 			CSqlStrBuilder scb = new CSqlStrBuilder(CDatabase.DBType, SqlAction.Update,
 				this.MasterTable, "TopicID=" + iID);
 			scb.AddStr("Child", "Child", "+", 1);
+			scb.AddStr("LastPostTime", DateTime.Now);
 			scb.AddStr("LastPost", strUserName + "$" + 				"6" + "$" + 				DateTime.Now + "$" + 				"从" + "$$1$1$2");
 			ExecuteNonQuery(scb.SqlString);
 		}
@@ -66,14 +67,14 @@ namespace dlls.bbs
 		public void IncHit(int iID)
 		{
 			CSqlStrBuilder scb = new CSqlStrBuilder(CDatabase.DBType, SqlAction.Update,
-				this.MasterTable, "[id]=" + iID);
+				this.MasterTable, "[TopicID]=" + iID);
 			scb.AddStr("hits", "hits", "+", 1);
 			this.ExecuteNonQuery(scb.SqlString);
 		}
 
 		public int GetHitCnt(int iID)
 		{
-			return Convert.ToInt32(this.ExecuteScalar("hits", iID));
+			return Convert.ToInt32(this.ExecuteScalar("select [hits] from " + MasterTable + " where [TopicID]=" + iID));
 		}
 
 		public int GetNextID(int iID)

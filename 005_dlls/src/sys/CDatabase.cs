@@ -57,6 +57,7 @@ namespace dlls.sys
 			}
 			catch (OleDbException oe)
 			{
+				ErrorMessage = oe.Message;
 				ErrMsg.Errmsg = oe;
 			}
 			finally

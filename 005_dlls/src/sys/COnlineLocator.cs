@@ -91,7 +91,7 @@ namespace dlls.sys
                 {
                     rs["lastimebk"] = DateTime.Now ;
                     rs["id"] = usr.OnlineID;
-                    return (int)rs["id"];
+                    return Convert.ToInt32(rs["id"]);
 
                 }
             }
@@ -136,10 +136,15 @@ namespace dlls.sys
 
 		public void AddOnlineStat(DataSet ds,string tableName,string statField)
 		{
+			ds.Tables[tableName].Columns.Add(statField,typeof(bool));
         }
 
 		public void SetOnlineStat(DataSet ds,string tableName,string userIDField,string statField)
-		{}
+		{
+			AddOnlineStat(ds,tableName,statField);
+			foreach(DataRow r in ds.Tables[tableName].Rows)
+				r[statField]=IsOnline(Convert.ToInt32(r[userIDField]));
+		}
 
 		/// <summary>
 		/// 判断某个用户是否在线
@@ -180,7 +185,7 @@ namespace dlls.sys
             int i=0 ;
             foreach(DataRow r in OnUser.Rows)
             {
-                if((int)r["boardid"]==iPos&&r["usergroupid"].ToString ()!="0")
+                if((int)r["boardid"]==iPos&&r["userid"].ToString ()!="0")
                     i++;
             }
             return i;
@@ -210,7 +215,7 @@ namespace dlls.sys
             int i = 0;
             foreach (DataRow r in OnUser.Rows)
             {
-                if ((int)r["boardid"] == iPos&&r["usergroupid"].ToString ()=="0" )
+                if ((int)r["boardid"] == iPos&&r["userid"].ToString ()=="0" )
                     i++;
             }
             return i;

@@ -99,6 +99,7 @@ namespace dlls.sys
                 {
                     usr.ID=rd.GetInt32(1);
                     usr.Name=rd.GetString(2);
+                    usr.Class=rd.GetString(3);
                 }
 			    rd.Close();
 			}
