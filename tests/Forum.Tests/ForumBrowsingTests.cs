@@ -12,18 +12,6 @@ public partial class ForumTests : IClassFixture<Site>
 
 	public ForumTests(Site site) { this.site = site; }
 
-	void Sql(string sql)
-	{
-		var psi = new ProcessStartInfo("sqlite3", "\"" + Path.Combine(site.Folder, "db/global.asa") + "\"") { UseShellExecute = false, RedirectStandardInput = true };
-		using (var p = Process.Start(psi))
-		{
-			p.StandardInput.WriteLine(".timeout 5000");
-			p.StandardInput.WriteLine(sql);
-			p.StandardInput.Close();
-			p.WaitForExit();
-		}
-	}
-
 	/// <summary>A guest's page, each in a new browser: the guest's zendanex cookie holds a non-ASCII name that HttpClient won't send back.</summary>
 	string GuestGet(string path)
 	{
@@ -77,7 +65,7 @@ public partial class ForumTests : IClassFixture<Site>
 	public void PageCtlPagesABoardsTopics()
 	{
 		for (int i = 1; i <= 12; i++)
-			Sql("INSERT INTO bbs_topic (TopicID, BoardID, Title, PostUserName, LastPost, LastPostTime) VALUES (" + (100 + i) + ", 3, 'paged " + i + "', 'test', 'test$0$$t$$1$1$2', datetime('now', '-" + i + " hours'));");
+			site.Sql("INSERT INTO bbs_topic (TopicID, BoardID, Title, PostUserName, LastPost, LastPostTime) VALUES (" + (100 + i) + ", 3, 'paged " + i + "', 'test', 'test$0$$t$$1$1$2', datetime('now', '-" + i + " hours'));");
 		{
 			string first = GuestGet("bbs/bbs_list.aspx?boardid=3");
 			Assert.Contains("页次：1/2 每页10个主题", first);
@@ -162,7 +150,7 @@ public partial class ForumTests : IClassFixture<Site>
 	[Fact]
 	public void DataFormLoadsTheOnlineTable()
 	{
-		Sql("INSERT INTO online (id, userid, username, boardid) VALUES (77, 1, 'dataformuser', 2);");
+		site.Sql("INSERT INTO online (id, userid, username, boardid) VALUES (77, 1, 'dataformuser', 2);");
 		using (var b = new Browser(site))
 		{
 			string page = b.Get("bbs/DataForm1.aspx");

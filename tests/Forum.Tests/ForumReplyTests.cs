@@ -10,7 +10,7 @@ public partial class ForumTests
 	[Fact]
 	public void MemberRepliesAndSeesTheReplyTheCountersAndTheLastPost()
 	{
-		Sql("INSERT INTO bbs_topic (TopicID, BoardID, Title, PostUserName, PostUserID, LastPost, LastPostTime) VALUES (200, 2, 'old topic', 'test', 1, 'test$200$x$old topic$$1$1$2', datetime('now', 'localtime', '-10 days'));" +
+		site.Sql("INSERT INTO bbs_topic (TopicID, BoardID, Title, PostUserName, PostUserID, LastPost, LastPostTime) VALUES (200, 2, 'old topic', 'test', 1, 'test$200$x$old topic$$1$1$2', datetime('now', 'localtime', '-10 days'));" +
 			"INSERT INTO bbs_bbs1 (RootID, ParentID, postuserid, Topic, Body, UserName) VALUES (200, 200, 1, 'old topic', 'first', 'test');");
 		using (var m = Login("test"))
 		{
@@ -51,7 +51,7 @@ public partial class ForumTests
 			string sql = "INSERT INTO bbs_topic (TopicID, BoardID, Title, Child) VALUES (300, 2, 'long topic', 10);";
 			for (int i = 1; i <= 11; i++)
 				sql += "INSERT INTO bbs_bbs1 (RootID, postuserid, Topic, Body) VALUES (300, 1, 'p', 'post" + i + "');";
-			Sql(sql);
+			site.Sql(sql);
 			string first = b.Get("bbs/bbs_view.aspx?board_id=2&topic_id=300");
 			Assert.Contains("var isLastPage = false;", first);
 			string last = b.PostBack("bbs/bbs_view.aspx?board_id=2&topic_id=300", first, new Dictionary<string, string> { { "__EVENTTARGET", "lnkGoLast" } });
@@ -68,10 +68,10 @@ public partial class ForumTests
 		using (var m = Login("test"))
 		{
 			string view = m.Get("bbs/bbs_view.aspx?board_id=2&topic_id=2");
-			Sql("ALTER TABLE bbs_bbs1 RENAME TO bbs_bbs1_off;");
+			site.Sql("ALTER TABLE bbs_bbs1 RENAME TO bbs_bbs1_off;");
 			string html;
 			try { html = m.PostBack("bbs/bbs_view.aspx?board_id=2&topic_id=2", view, new Dictionary<string, string> { { "txtContent", "lost" }, { "btnOK", "发表回复" } }); }
-			finally { Sql("ALTER TABLE bbs_bbs1_off RENAME TO bbs_bbs1;"); }
+			finally { site.Sql("ALTER TABLE bbs_bbs1_off RENAME TO bbs_bbs1;"); }
 			Assert.Equal("/bbs/sayformerr.aspx", m.LastUrl.AbsolutePath);
 			Assert.Contains("发表失败", html);
 		}
@@ -95,7 +95,7 @@ public partial class ForumTests
 	[Fact]
 	public void AdminMemberSeesTheOnlineUsersIp()
 	{
-		Sql("INSERT INTO member ([name], [password], [class]) VALUES ('boss', 'CC03E747A6AFBBCBF8BE7668ACFEBEE5', 'admin');");
+		site.Sql("INSERT INTO member ([name], [password], [class]) VALUES ('boss', 'CC03E747A6AFBBCBF8BE7668ACFEBEE5', 'admin');");
 		using (var boss = Login("boss"))
 		{
 			boss.Get("bbs/bbs_list.aspx?boardid=2");

@@ -19,21 +19,11 @@ Public Class MemberTests
         Return b.Post("login.aspx", New Dictionary(Of String, String) From {{"memberName", name}, {"memberPass", password}, {"keepLogin", ""}})
     End Function
 
-    ''' <summary>Runs SQL on the started site's database with sqlite3 and returns what it prints.</summary>
-    Friend Shared Function Sql(ByVal site As Site, ByVal text As String) As String
-        Dim psi As New ProcessStartInfo("sqlite3", """" & Path.Combine(site.Folder, "db/global.asa") & """ """ & text & """") With {.UseShellExecute = False, .RedirectStandardOutput = True}
-        Using p As Process = Process.Start(psi)
-            Dim output As String = p.StandardOutput.ReadToEnd()
-            p.WaitForExit()
-            Return output.Trim()
-        End Using
-    End Function
-
     <Fact>
     Public Sub GuestsMessageShowsOnAPagedGuestbook()
         Using b As New Browser(site)
-            Dim records As Integer = CInt(Sql(site, "SELECT COUNT(*) FROM guest WHERE GuestIsPassed"))
-            Sql(site, "WITH RECURSIVE n(i) AS (SELECT 1 UNION ALL SELECT i+1 FROM n WHERE i<" & (24 - records) & ") INSERT INTO guest (GuestName, GuestTitle, GuestContent, GuestIsPassed) SELECT 'filler', 'filler', 'filler '||i, -1 FROM n")
+            Dim records As Integer = CInt(site.Sql("SELECT COUNT(*) FROM guest WHERE GuestIsPassed"))
+            site.Sql("WITH RECURSIVE n(i) AS (SELECT 1 UNION ALL SELECT i+1 FROM n WHERE i<" & (24 - records) & ") INSERT INTO guest (GuestName, GuestTitle, GuestContent, GuestIsPassed) SELECT 'filler', 'filler', 'filler '||i, -1 FROM n")
             Assert.Contains("action=""guestbook.aspx?action=savewrite""", b.Get("GuestWrite.aspx"))
             Assert.Contains("添加留言成功", b.Post("guestbook.aspx?action=savewrite", Message("路人甲", "你好", "游客的留言")))
             Dim list As String = b.Get("guestbook.aspx")
@@ -78,7 +68,7 @@ Public Class MemberTests
             b.PostBack("reg.aspx", form, New Dictionary(Of String, String) From {{"Txtname", "wangwu"}, {"Txtpwd", "ww2024"}, {"Txtpwd2", "ww2024"},
                 {"Txtemail", "ww@example.com"}, {"Txtask", "q"}, {"Txthd", "a"}, {"sex", "Radm"}, {"Textyear", "1990"}, {"Dromon", "5"}, {"Droday", "3"}, {"Btnreg", "注册"}})
             Assert.Equal("/Regok.aspx", b.LastUrl.AbsolutePath)
-            Assert.Equal("1990-05-03 00:00:00", Sql(site, "SELECT birthday FROM member WHERE name='wangwu'"))
+            Assert.Equal("1990-05-03 00:00:00", site.Sql("SELECT birthday FROM member WHERE name='wangwu'"))
             Dim now As String = b.Get("nowlogin.aspx")
             Assert.Contains("<form method=""post"" action=""login.aspx"">", now)
             Assert.Contains("欢迎 wangwu", LogIn(b, "wangwu", "ww2024"))

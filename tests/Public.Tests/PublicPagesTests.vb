@@ -23,9 +23,7 @@ Public Class PublicPagesTests
 
     <Fact>
     Public Sub CategoryListPagesAndShowsTheCategorysHotList()
-        Using p As Diagnostics.Process = Diagnostics.Process.Start(New Diagnostics.ProcessStartInfo("sqlite3", """" & Path.Combine(site.Folder, "db/global.asa") & """ ""WITH RECURSIVE n(i) AS (SELECT 1 UNION ALL SELECT i+1 FROM n WHERE i<11) INSERT INTO article (title, classid, sireclass) SELECT 'paged '||i, 7, 5 FROM n""") With {.UseShellExecute = False})
-            p.WaitForExit()
-        End Using
+        site.Sql("WITH RECURSIVE n(i) AS (SELECT 1 UNION ALL SELECT i+1 FROM n WHERE i<11) INSERT INTO article (title, classid, sireclass) SELECT 'paged '||i, 7, 5 FROM n")
         Using b As New Browser(site)
             Dim first As String = b.Get("list.aspx?cid=7")
             Assert.Contains("分页: 1/2", first)

@@ -14,14 +14,17 @@ namespace SiteHost
 	/// Starts the web application the README's way (site.sh) on a free loopback port, from a fresh
 	/// copy of the site folder and so of the database, and stops it on Dispose.
 	/// </summary>
-	public sealed class Site : IDisposable
+	public class Site : IDisposable
 	{
 		public static readonly string Root = FindRoot();
 		public readonly string Folder;
 		public readonly int Port;
 		readonly string work;
 
-		public Site()
+		public Site() : this(null) { }
+
+		/// <param name="change">Changes the copy's files (settings, style, language) before it starts.</param>
+		protected Site(Action<string> change)
 		{
 			work = Path.Combine(Path.GetTempPath(), "zdx-" + Guid.NewGuid().ToString("N"));
 			Folder = Path.Combine(work, "site");
@@ -29,6 +32,7 @@ namespace SiteHost
 			Run("cp", "-rL", Path.Combine(Root, "002_Zendanex/src"), Folder);
 			File.Delete(Path.Combine(Folder, "db/global.asa"));
 			Port = FreePort();
+			if (change != null) change(Folder);
 			Run("bash", Path.Combine(Root, "site.sh"), "start");
 			using (var b = new Browser(this))
 			{
@@ -55,6 +59,22 @@ namespace SiteHost
 			var psi = new ProcessStartInfo("sh", "-c 'sqlite3 \"" + dir + "db/global.asa\" < \"" + src + "/db/global.sql\"'")
 			{ UseShellExecute = false };
 			using (var p = Process.Start(psi)) p.WaitForExit();
+		}
+
+		/// <summary>Runs SQL on this copy's database with sqlite3 and returns what it prints.</summary>
+		public string Sql(string text)
+		{
+			var psi = new ProcessStartInfo("sqlite3", "\"" + Path.Combine(Folder, "db/global.asa") + "\"")
+			{ UseShellExecute = false, RedirectStandardInput = true, RedirectStandardOutput = true };
+			using (var p = Process.Start(psi))
+			{
+				p.StandardInput.WriteLine(".timeout 5000");
+				p.StandardInput.WriteLine(text.TrimEnd().EndsWith(";") ? text : text + ";");
+				p.StandardInput.Close();
+				string output = p.StandardOutput.ReadToEnd();
+				p.WaitForExit();
+				return output.Trim();
+			}
 		}
 
 		public string Url(string path) { return "http://127.0.0.1:" + Port + "/" + path; }
