@@ -10,6 +10,7 @@ using Mono.Data.Sqlite;
 public sealed class OleDbConnection : DbConnection
 {
     private string connectionString = "";
+    private string dataSource = "";
     private ConnectionState state = ConnectionState.Closed;
     private int lastIdentity;
 
@@ -25,7 +26,14 @@ public sealed class OleDbConnection : DbConnection
     public override string ConnectionString
     {
         get { return connectionString; }
-        set { connectionString = value ?? ""; }
+        set
+        {
+            connectionString = value ?? "";
+            DbConnectionStringBuilder builder = new DbConnectionStringBuilder();
+            builder.ConnectionString = connectionString;
+            object path;
+            dataSource = builder.TryGetValue("Data Source", out path) ? path.ToString() : "";
+        }
     }
 
     public override ConnectionState State
@@ -35,13 +43,7 @@ public sealed class OleDbConnection : DbConnection
 
     public override string DataSource
     {
-        get
-        {
-            DbConnectionStringBuilder builder = new DbConnectionStringBuilder();
-            builder.ConnectionString = connectionString;
-            object value;
-            return builder.TryGetValue("Data Source", out value) ? value.ToString() : "";
-        }
+        get { return dataSource; }
     }
 
     public override string Database
