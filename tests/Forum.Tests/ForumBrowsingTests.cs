@@ -1,6 +1,8 @@
+using System;
 using System.Collections.Generic;
 using System.Diagnostics;
 using System.IO;
+using System.Net;
 using System.Text.RegularExpressions;
 using SiteHost;
 using Xunit;
@@ -82,10 +84,15 @@ public partial class ForumTests : IClassFixture<Site>
 	[Fact]
 	public void OnlineCountsMembersAndGuestsPerBoard()
 	{
-		using (var member = Login("test"))
+		using (var member = new Browser(site))
 		{
-			Assert.Contains("上共有<B> 0</B> 位会员 <B>1</B> 位客人", GuestGet("bbs/bbs_list.aspx?boardid=5"));
-			Assert.Contains("上共有<B> 1</B> 位会员 <B>1</B> 位客人", member.Get("bbs/bbs_list.aspx?boardid=5"));
+			Assert.Contains("上共有<B> 0</B> 位会员 <B>1</B> 位客人", member.Get("bbs/bbs_list.aspx?boardid=5"));
+			// The visitor's cookie as a browser sends it back; HttpClient won't send its non-ASCII name.
+			var uri = new Uri(site.Url(""));
+			member.Cookies.Add(uri, new Cookie("zendanex", Regex.Replace(member.Cookies.GetCookies(uri)["zendanex"].Value, "username=[^&]*", "username=guest")));
+			member.Post("login.aspx", new Dictionary<string, string> { { "memberName", "test" }, { "memberPass", "test123" } });
+			Assert.Contains("上共有<B> 1</B> 位会员 <B>0</B> 位客人", member.Get("bbs/bbs_list.aspx?boardid=5"));
+			Assert.Contains("上共有<B> 1</B> 位会员 <B>1</B> 位客人", GuestGet("bbs/bbs_list.aspx?boardid=5"));
 			member.Get("bbs/bbs_list.aspx?boardid=3");
 			Assert.Contains("上共有<B> 0</B> 位会员 <B>2</B> 位客人", GuestGet("bbs/bbs_list.aspx?boardid=5"));
 		}

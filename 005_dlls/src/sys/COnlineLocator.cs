@@ -77,6 +77,8 @@ namespace dlls.sys
                         rs["boardid"] = iPos;
                         rs["stats"] = stats;
                         rs["lastimebk"] = DateTime.Now;
+                        rs["userid"] = usr.ID;
+                        rs["username"] = usr.Name;
                         return int.Parse(rs["id"].ToString());
                     }
             }
