@@ -37,7 +37,7 @@ Public Class Frmmain
         i = 1
         i = 1
         ' Fills the list from "add1" upward, stopping at the first key whose lookup throws or
-        ' after "add10".
+        ' after "add10"; i is then the next free key for a new address.
         Do
             Try
                 ol.Comadds.Items.Add(CType(oSet.Items("add" & CStr(i)), Object))
@@ -54,6 +54,7 @@ Public Class Frmmain
                 ' that fetch fails.
                 myadd.Url = CType(ol.Comadds.Text, String)
                 oSet.Items("add") = (ol.Comadds.Text)
+                If i <= 10 And Not ol.Comadds.Items.Contains(ol.Comadds.Text) Then oSet.Items("add" & CStr(i)) = ol.Comadds.Text
                 ' The first table must have "class" and "classID" columns, or the binding below
                 ' fails.
                 Comtype.DataSource = myadd.Getnewstypelist().Tables(0)

@@ -57,10 +57,10 @@ Public Class admin_guestbook
         Dim recordcount As Integer = lytemp2.Getsetset.Tables("guest").Rows.Count
         Dim pagesize As Integer = 10
         Dim pagenow As Integer = CInt(Request.QueryString("page"))
-        If recordcount Mod pagesize = 0 Or recordcount < pagesize Then
-            pagecount = CInt(recordcount / pagesize)
+        If recordcount Mod pagesize = 0 Then
+            pagecount = recordcount \ pagesize
         Else
-            pagecount = CInt(recordcount / pagesize + 1)
+            pagecount = recordcount \ pagesize + 1
         End If
         Dim last As Integer
         Try

@@ -66,6 +66,8 @@ Public Class admin_move
             Exit Sub
         End Try
         addnewstart() '修改时间戳记
+        bl.FPage("page" & yuanclass) = Nothing
+        bl.FPage("page" & mdclass) = Nothing
         Labinfo.Text = "转移成功"
     End Sub
 End Class

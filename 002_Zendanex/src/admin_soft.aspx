@@ -8,6 +8,7 @@
 <asp:DataGrid id="Datashow" runat="server" AutoGenerateColumns="False">
 <Columns>
 <asp:BoundColumn DataField="sid" HeaderText="ID" />
+<asp:BoundColumn DataField="classid" HeaderText="栏目" />
 <asp:BoundColumn DataField="sname" HeaderText="软件名称" />
 <asp:BoundColumn DataField="sdate" HeaderText="日期" />
 <asp:ButtonColumn CommandName="Delete" Text="删除" />

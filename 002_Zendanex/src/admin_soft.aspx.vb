@@ -74,6 +74,8 @@ Public Class admin_soft
             Cmd = New OleDbCommand(strSQL, mydata.GetObjconn)
             Cmd.ExecuteNonQuery()
             mydata.GetObjconn.Close()
+            bl.FPage("page" & Val(e.Item.Cells(1).Text)) = Nothing
+            bl.ClassHot("hot" & Val(e.Item.Cells(1).Text)) = Nothing
         Catch ex As Exception
             ' Closed here as well, because the Close in the Try is skipped once the command
             ' throws.

@@ -69,6 +69,14 @@ Public Class resadd
                 bl.addnewstart()
                 bl.FPage("page" & Val(newslb)) = Nothing
                 bl.ClassHot("hot" & Val(newslb)) = Nothing
+                Dim addnum As New OleDbCommand("UPDATE admin SET addnum=addnum+1 WHERE username=?", addRead.GetObjconn)
+                addnum.Parameters.AddWithValue("@username", adminuser)
+                Try
+                    addRead.GetObjconn.Open()
+                    addnum.ExecuteNonQuery()
+                Finally
+                    addRead.GetObjconn.Close()
+                End Try
                 Return True
             Else
                 Return False

@@ -167,9 +167,12 @@ Public Class AdminTests
     <Fact>
     Public Sub ArticlesOfOneCategoryAreMovedToAnotherAndRecounted()
         Using b As New Browser(site)
+            Assert.DoesNotContain("show.aspx?id=5&", b.Get("list.aspx?cid=4"))
             Dim html As String = b.Get("admin_move.aspx")
             Assert.Contains("转移成功", b.PostBack("admin_move.aspx", html, Pairs("Droyuan", "6", "Dromd", "4", "Btnzy", "转移")))
+            Dim list As String = b.Get("list.aspx?cid=4")
             For Each id As Integer In {3, 5}
+                Assert.Contains("show.aspx?id=" & id & "&", list)
                 Assert.Contains("<option selected=""selected"" value=""4"">", b.Get("articleedit.aspx?id=" & id))
             Next
             html = b.Get("admin_reset.aspx")
@@ -191,7 +194,10 @@ Public Class AdminTests
             b.PostBack("admin_softAdd.aspx", html, f)
             html = b.Get("admin_soft.aspx")
             Assert.Contains("<td>测试工具</td>", html)
+            Dim list As String = "downlist.aspx?cid=" & site.Sql("SELECT classid FROM download WHERE sname='测试工具'")
+            Assert.Contains("测试工具", b.Get(list))
             Assert.DoesNotContain("测试工具", b.PostBack("admin_soft.aspx", html, Click(html, "测试工具", "删除")))
+            Assert.DoesNotContain("测试工具", b.Get(list))
             Assert.Contains("name=""Textsname""", b.Get("admin_softedit.aspx"))
         End Using
     End Sub
@@ -201,6 +207,7 @@ Public Class AdminTests
         Using b As New Browser(site)
             Assert.Contains("action=sh&id=3", b.Get("admin_guestbook.aspx?action=fsh&id=3"))
             Assert.Contains("action=fsh&id=3", b.Get("admin_guestbook.aspx?action=sh&id=3"))
+            Assert.Contains("分页: 1/1", b.Get("admin_guestbook.aspx"))
             Dim found As String = b.Post("admin_guestbook.aspx", Pairs("keyword", "下载"))
             Assert.Contains("请问如何下载", found)
             Assert.DoesNotContain("网站不错", found)

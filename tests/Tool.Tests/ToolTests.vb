@@ -32,10 +32,49 @@ Public Class ToolTests
         Assert.Equal(New Integer() {4, 5, 2, 3}, ids.ToArray())
         Using b As New Browser(site)
             Assert.DoesNotContain("Tool article", b.Get("list.aspx?cid=5"))
+            Dim count As Integer = CInt(site.Sql("SELECT addnum FROM admin WHERE username='admin'"))
             Assert.True(Proxy().AddNews("admin", "admin888", "5", "Tool article", True, "", "Tool body", "Tool summary", "tool", "Tool writer", "Tool source"))
+            Assert.Equal(count + 1, CInt(site.Sql("SELECT addnum FROM admin WHERE username='admin'")))
             Assert.Contains("Tool article", b.Get("list.aspx?cid=5"))
             Assert.Contains("Tool article", Headlines(b))
         End Using
+    End Sub
+
+    ''' <summary>File > 打开服务器 on the tool's main form, under an Xvfb of its own where no display is set.</summary>
+    <Fact>
+    Public Sub ConfirmedNewAddressIsSavedUnderTheNextKeyAndOfferedNextTime()
+        Dim xvfb As Diagnostics.Process = Nothing
+        If Environment.GetEnvironmentVariable("DISPLAY") = "" Then
+            xvfb = Diagnostics.Process.Start(New Diagnostics.ProcessStartInfo("Xvfb", "-displayfd 1 -nolisten tcp") With {.UseShellExecute = False, .RedirectStandardOutput = True})
+            Environment.SetEnvironmentVariable("DISPLAY", ":" & xvfb.StandardOutput.ReadLine())
+        End If
+        Dim file As String = Path.GetTempFileName()
+        Try
+            Using form As New tools.Frmmain, timer As New Timer With {.Interval = 200}
+                form.oSet = New tools.Settings(file)
+                form.oSet.Items("add1") = "http://a.example/service/resadd.asmx"
+                Dim offered As String() = {}
+                ' Answers the address dialog: notes what it offers, types the site's address, confirms.
+                AddHandler timer.Tick, Sub()
+                                           Dim dialog As Form = Application.OpenForms.OfType(Of tools.FrmLogin)().FirstOrDefault()
+                                           If dialog Is Nothing Then Return
+                                           Dim box As ComboBox = dialog.Controls("Comadds")
+                                           offered = box.Items.Cast(Of String)().ToArray()
+                                           box.Text = site.Url("service/resadd.asmx")
+                                           CType(dialog.Controls("BtnEnter"), Button).PerformClick()
+                                       End Sub
+                timer.Start()
+                Dim open As Reflection.MethodInfo = GetType(tools.Frmmain).GetMethod("MenuOpen_Click", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
+                open.Invoke(form, {Nothing, EventArgs.Empty})
+                Assert.Equal(site.Url("service/resadd.asmx"), New tools.Settings(file).Items("add2"))
+                open.Invoke(form, {Nothing, EventArgs.Empty})
+                Assert.Equal({"http://a.example/service/resadd.asmx", site.Url("service/resadd.asmx")}, offered)
+                Assert.Null(New tools.Settings(file).Items("add3"))
+            End Using
+        Finally
+            IO.File.Delete(file)
+            If xvfb IsNot Nothing Then xvfb.Kill()
+        End Try
     End Sub
 
     <Fact>
