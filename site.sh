@@ -28,6 +28,7 @@ PATH="$root/stubs:$PATH" MONO_IOMAP=all nohup fastcgi-mono-server4 "/application
   "/socket=tcp:127.0.0.1:$fport" > "$run/fastcgi.log" 2>&1 &
 echo $! > "$run/fastcgi.pid"
 cat > "$run/nginx.conf" <<CONF
+user $(id -un) $(id -gn);
 pid $run/nginx.pid;
 error_log $run/nginx-error.log;
 events { worker_connections 64; }

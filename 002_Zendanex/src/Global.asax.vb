@@ -95,7 +95,7 @@ Public Class [Global]
             If Request.QueryString("style") <> "" Then
                 Session("style") = Request.QueryString("style")
             End If
-            If Session("style") = "" Then
+            If CStr(Session("style")) = "" Then
                 Session("style") = 0
             End If
             Dim lang As String = Request.QueryString("lang")

@@ -80,6 +80,7 @@ Public Class downlist1
                         Response.Write(steprow("classid"))
                         Response.Write(">")
                         Response.Write(steprow("class"))
+                        Response.Write("</a>")
                         Exit Sub
                     Else
                         rid = CType(steprow("parentID"), Short)

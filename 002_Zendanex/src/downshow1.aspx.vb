@@ -72,6 +72,7 @@ Public Class downshow1
                         Response.Write(steprow("classid"))
                         Response.Write(">")
                         Response.Write(steprow("class"))
+                        Response.Write("</a>")
                         Exit Sub
                     Else
                         rid = CType(steprow("parentID"), Short)

@@ -1,4 +1,4 @@
-<%@ Page Language="VB" AutoEventWireup="false" Inherits="Zendanex.GuestBook" %>
+<%@ Page Language="VB" AutoEventWireup="false" ValidateRequest="false" Inherits="Zendanex.GuestBook" %>
 <html>
 <head><meta charset="utf-8"><title><%= myConst("sitename") %> - 留言本</title></head>
 <body>

@@ -81,6 +81,8 @@ Public Class GuestBook
             guestinfo = "＃ 留言删除失败!<br>"
         Else
             guestinfo = "＃ 留言删除成功!<br>"
+            bl.lytemp.Getsetset.Clear()
+            bl.lytemp.Setset()
         End If
     End Sub
 
@@ -137,7 +139,7 @@ Public Class GuestBook
         ElseIf Request.QueryString("guestid") <> Nothing Then
             sset.Sql = "SELECT TOP " & pageSize & " * FROM guest WHERE GuestId=" & Val(Request.QueryString("guestid")) & " AND GuestIsPassed=True ORDER BY GuestId DESC"
         ElseIf Request.QueryString("action") = "user" Then
-            sset.Sql = "SELECT * FROM guest WHERE GuestName=" & bl.SqlStr(Session("name").ToString) & " ORDER BY GuestId DESC"
+            sset.Sql = "SELECT * FROM guest WHERE GuestName=" & bl.SqlStr(Session("name") & "") & " ORDER BY GuestId DESC"
         ElseIf Request.Form("keyword") <> "" Then
             sset.Sql = "SELECT * FROM guest WHERE (GuestTitle LIKE " & bl.SqlStr("%" & Request.Form("keyword") & "%") & " OR GuestContent LIKE " & bl.SqlStr("%" & Request.Form("keyword") & "%") & ") AND GuestIsPassed=True ORDER BY GuestId DESC"
         End If
@@ -194,7 +196,7 @@ Public Class GuestBook
             End If
         End If
 
-        If Request.Form("GuestName") <> "" Then
+        If Request.Form("GuestName") <> "" And Request.Form("GuestContent") <> "" Then
 
             If Session("logined") = True Then
                 bl.datalist.SetInsertBegin()

@@ -67,6 +67,7 @@ Public Class imgnewslist
                     Response.Write(dr("classid"))
                     Response.Write(">")
                     Response.Write(dr("class"))
+                    Response.Write("</a>")
                     Exit Sub
                 Else
                     classid = dr("parentID")

@@ -77,7 +77,7 @@ Public Class list
                     Response.Write(bl.oSet.Items("sitename"))
                     Response.Write("</a>  >>  <a href=" & dRow("ccurl") & "?cid=" & dRow("classid") & ">")
                     Response.Write(dRow("class"))
-
+                    Response.Write("</a>")
                     Exit Sub
                 Else
                     cid = dRow("parentID")

@@ -52,10 +52,7 @@ Public Class login
                         Keep = 0
                 End Select
                 If Not dlls.sys.CUser.login(PassPort, PassWord, Keep) Then Return False
-                Dim row As DataRow = bl.yzUser(PassPort, bl.EncryptPassword(PassWord, "md5")).Tables(0).Rows(0)
-                For Each col As String In New String() {"name", "male", "qq", "msn", "icq", "email", "homepage"}
-                    Session(col) = row(col)
-                Next
+                LoadMember(CInt(Response.Cookies("zendanex")("userid")))
                 Return True
 
             Else

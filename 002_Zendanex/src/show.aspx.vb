@@ -46,7 +46,7 @@ Public Class show
                     Response.Write(bl.oSet.Items("sitename"))
                     Response.Write("</a>  >>  <a href=list.aspx?cid=" & dRow("classid") & ">")
                     Response.Write(dRow("class"))
-
+                    Response.Write("</a>")
                     Exit Sub
                 Else
                     cid = dRow("parentID")

@@ -40,7 +40,7 @@ Public Class WebMain1
                     Response.Write(bl.oSet.Items("sitename"))
                     Response.Write("</a>  >>  <a href=list.aspx?cid=" & dRow("classid") & ">")
                     Response.Write(dRow("class"))
-
+                    Response.Write("</a>")
                     Exit Sub
                 Else
                     cid = dRow("parentID")

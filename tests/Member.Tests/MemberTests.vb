@@ -25,7 +25,11 @@ Public Class MemberTests
             Dim records As Integer = CInt(site.Sql("SELECT COUNT(*) FROM guest WHERE GuestIsPassed"))
             site.Sql("WITH RECURSIVE n(i) AS (SELECT 1 UNION ALL SELECT i+1 FROM n WHERE i<" & (24 - records) & ") INSERT INTO guest (GuestName, GuestTitle, GuestContent, GuestIsPassed) SELECT 'filler', 'filler', 'filler '||i, -1 FROM n")
             Assert.Contains("action=""guestbook.aspx?action=savewrite""", b.Get("GuestWrite.aspx"))
+            Assert.DoesNotContain("添加留言成功", b.Post("guestbook.aspx?action=savewrite", Message("路人甲", "空的", "")))
             Assert.Contains("添加留言成功", b.Post("guestbook.aspx?action=savewrite", Message("路人甲", "你好", "游客的留言")))
+            Dim mine As String = b.Get("guestbook.aspx?action=user")
+            Assert.Contains("搜索留言", mine)
+            Assert.DoesNotContain("游客的留言", mine)
             Dim list As String = b.Get("guestbook.aspx")
             Assert.Contains("路人甲 [游客] (酷哥)", list)
             Assert.Contains("游客的留言", list)
@@ -35,12 +39,14 @@ Public Class MemberTests
     End Sub
 
     <Fact>
-    Public Sub MemberPostsFindsEditsAndDeletesOwnMessage()
-        Using b As New Browser(site)
+    Public Sub MemberKeptByTheCookiePostsFindsEditsAndDeletesOwnMessage()
+        Using first As New Browser(site), b As New Browser(site)
             Dim reg As Dictionary(Of String, String) = Message("lisi", "新会员报到", "注册时的留言")
             reg("reg") = "1" : reg("psw") = "lisi01" : reg("question") = "q" : reg("answer") = "a" : reg("GuestEmail") = "lisi@example.com"
-            Assert.Contains("会员注册成功", b.Post("guestbook.aspx?action=savewrite", reg))
-            Assert.Contains("欢迎 lisi", LogIn(b, "lisi", "lisi01"))
+            Assert.Contains("会员注册成功", first.Post("guestbook.aspx?action=savewrite", reg))
+            Assert.Contains("欢迎 lisi", LogIn(first, "lisi", "lisi01"))
+            ' A new session that brings only the login cookie.
+            b.Cookies.Add(first.Cookies.GetCookies(New Uri(site.Url("")))("zendanex"))
             Assert.Contains("添加留言成功", b.Post("guestbook.aspx?action=savewrite", Message("lisi", "会员来了", "会员的留言")))
             Dim list As String = b.Get("guestbook.aspx")
             Assert.Contains("lisi [会员] (酷哥)", list)
@@ -53,11 +59,14 @@ Public Class MemberTests
             Assert.Contains("会员来了", found)
             Assert.DoesNotContain("新会员报到", found)
             Assert.Contains("<input name=""GuestTitle"" value=""会员来了"">", b.Get("guestbook.aspx?action=edit&guestid=" & id))
-            Dim edit As New Dictionary(Of String, String) From {{"GuestTitle", "改过的标题"}, {"Image", "2"}, {"GuestFace", "1"}, {"GuestIsPrivate", "False"}, {"GuestContent", "改过的内容"}}
+            Dim edit As New Dictionary(Of String, String) From {{"GuestTitle", "改过的标题"}, {"Image", "2"}, {"GuestFace", "1"}, {"GuestIsPrivate", "False"}, {"GuestContent", "改过的内容<BR>第二行"}}
             Assert.Contains("修改留言成功", b.Post("guestbook.aspx?action=saveedit&id=" & id, edit))
-            Assert.Contains("改过的内容", b.Get("guestbook.aspx"))
+            list = b.Get("guestbook.aspx")
+            Assert.Contains("改过的内容", list)
+            Dim count As Integer = CInt(Regex.Match(list, "共有(\d+)个记录").Groups(1).Value)
             Assert.Contains("留言删除成功", b.Get("guestbook.aspx?action=del&id=" & id))
             Assert.DoesNotContain("改过的内容", b.Get("guestbook.aspx?action=user"))
+            Assert.Contains("共有" & (count - 1) & "个记录", b.Get("guestbook.aspx"))
         End Using
     End Sub
 
@@ -95,6 +104,13 @@ Public Class MemberTests
             Dim js As String = b.Get("JS_CODE.aspx")
             Assert.StartsWith("document.write('<a href=""default.aspx"">Zendanex</a>", js.Trim())
             Assert.DoesNotContain("</html>", js)
+            Assert.Matches("在线: [1-9]\d*'\);", js)
+            Using h As New HttpClient
+                h.DefaultRequestHeaders.Add("User-Agent", "Mozilla/5.0 (X11; Linux x86_64) AppleWebKit/537.36 (KHTML, like Gecko) Chrome/120.0 Safari/537.36")
+                Dim script As String = Regex.Match(h.GetStringAsync(site.Url("reg.aspx")).Result, "/(WebResource\.axd[^""]+)").Groups(1).Value
+                Assert.NotEqual("", script)
+                Assert.DoesNotContain("Copyright (C) Zendanex.net", h.GetStringAsync(site.Url(Net.WebUtility.HtmlDecode(script))).Result)
+            End Using
             Dim back As String = b.PostBack("test.aspx", b.Get("test.aspx"), New Dictionary(Of String, String) From {{"__EVENTTARGET", "Button1"}, {"Check1", "on"}})
             Assert.Contains("id=""Check1"" type=""checkbox"" name=""Check1"" checked=""checked""", back)
         End Using

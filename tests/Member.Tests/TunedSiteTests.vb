@@ -44,6 +44,9 @@ Public Class TunedSiteTests
     Public Sub StyleAndLanguageSwitchHoldForTheSession()
         Using b As New Browser(site), h As New HttpClient(New HttpClientHandler With {.CookieContainer = b.Cookies})
             Assert.Contains("<img src=""pic/bullet.gif"">", b.Get("Regok.aspx"))
+            Assert.Contains("用户名或密码错误", MemberTests.LogIn(b, "test", "x"))
+            b.Get("nowlogin.aspx?lang=en")
+            Assert.Contains("Wrong name or password", MemberTests.LogIn(b, "test", "x"))
             Dim request As New HttpRequestMessage(HttpMethod.Get, site.Url("setstyle.aspx?style=2"))
             request.Headers.Referrer = New Uri(site.Url("Regok.aspx"))
             Using r As HttpResponseMessage = h.SendAsync(request).Result
@@ -51,9 +54,6 @@ Public Class TunedSiteTests
                 Assert.Contains("<img src=""pic/bullet2.gif"">", r.Content.ReadAsStringAsync().Result)
             End Using
             Assert.Contains("<img src=""pic/bullet2.gif"">", b.Get("nowlogin.aspx"))
-            Assert.Contains("用户名或密码错误", MemberTests.LogIn(b, "test", "x"))
-            b.Get("nowlogin.aspx?lang=en")
-            Assert.Contains("Wrong name or password", MemberTests.LogIn(b, "test", "x"))
         End Using
     End Sub
 End Class

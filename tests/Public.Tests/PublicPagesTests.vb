@@ -34,6 +34,7 @@ Public Class PublicPagesTests
             Assert.Contains("分页: 2/2", last)
             Assert.EndsWith(",8,6", Ids(Part(last, "newslist"), "show.aspx"))
             Assert.Equal(3, Ids(Part(last, "newslist"), "show.aspx").Split(","c).Length)
+            Assert.Contains(">>  <a href=list.aspx?cid=4>新闻中心</a></div>", b.Get("list.aspx?cid=4"))
         End Using
     End Sub
 

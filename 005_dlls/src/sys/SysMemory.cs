@@ -20,7 +20,7 @@ namespace dlls.sys
 		/// </summary>
 		public static ArrayList pagelist = new ArrayList(new string[] {
 			"admin_verifyimg.aspx", "resadd.asmx", "js_code.aspx", "popmenu.js",
-			"loadchildbbs.aspx", "loadonline.aspx", "loadnewbbs.aspx" });
+			"loadchildbbs.aspx", "loadonline.aspx", "loadnewbbs.aspx", "webresource.axd" });
 	}
 
 	public enum DatabaseType { Access, SQL }
