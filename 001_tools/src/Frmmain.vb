@@ -109,7 +109,13 @@ Public Class Frmmain
         End If
         ' The arguments are positional and must match the service's parameter order; image
         ' address, author and source may be empty.
-        If myadd.AddNews(Textuser.Text, Textpwd.Text, CStr(Comtype.SelectedValue), Textnewstitle.Text, chktj.Checked, Textimgadd.Text, Textcontent.Text, Textjj.Text, Textabout.Text, Textzz.Text, Textly.Text) = True Then
+        ' A service call that throws, such as an unreachable server, counts as a failed post.
+        Dim added As Boolean
+        Try
+            added = myadd.AddNews(Textuser.Text, Textpwd.Text, CStr(Comtype.SelectedValue), Textnewstitle.Text, chktj.Checked, Textimgadd.Text, Textcontent.Text, Textjj.Text, Textabout.Text, Textzz.Text, Textly.Text)
+        Catch ex As Exception
+        End Try
+        If added = True Then
             MessageBox.Show("添加文章成功！")
             ' Only the article text fields are cleared; category, credentials, author and source
             ' stay for the next article.

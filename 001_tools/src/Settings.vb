@@ -69,6 +69,7 @@ Public Class Settings
             RegKey = Registry.CurrentUser.OpenSubKey(path)
 
             regValue = RegKey.GetValue(value)
+            RegKey.Close()
 
         Catch
             If Not RegKey Is Nothing Then RegKey.Close()

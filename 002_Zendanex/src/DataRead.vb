@@ -86,6 +86,7 @@ Public Class DataRead
             myconn.Close()
         Catch ex As Exception
             myconn.Close()
+            Me.ErrorMsg = ex.Message
         End Try
     End Sub
 

@@ -59,7 +59,9 @@ Public Class Settings
             r = New XmlTextReader(FileName)
             ' External DTDs and entities named in the file are not fetched.
             r.XmlResolver = Nothing
-            Do While r.Read() And r.Name = lang
+            r.ReadToFollowing(lang)
+            Dim depth As Integer = r.Depth
+            Do While r.Read() And r.Depth > depth
                 Select Case r.NodeType
                     Case XmlNodeType.Element
                         If Not r.Name = "appsettings" Then

@@ -74,7 +74,7 @@ Public Class admin_guestbook
         ElseIf Not (Request.QueryString("guestid") = vbNullString) Then
             sset.Sql = "SELECT TOP " & pagesize & " * FROM guest WHERE GuestId=" & SafeId(Request.QueryString("guestid")) & " ORDER BY GuestId DESC"
         ElseIf Request.QueryString("action") = "user" Then
-            sset.Sql = "SELECT * FROM guest WHERE GuestName=" & SqlStr(Session("name").ToString) & " ORDER BY GuestId DESC"
+            sset.Sql = "SELECT * FROM guest WHERE GuestName=" & SqlStr(Session("name") & "") & " ORDER BY GuestId DESC"
         ElseIf Not (Request.Form("keyword") = "") Then
             sset.Sql = "SELECT * FROM guest WHERE GuestTitle LIKE" & SqlStr("%" & Request.Form("keyword") & "%") & "OR GuestContent LIKE " & SqlStr("%" & Request.Form("keyword") & "%") & " ORDER BY GuestId DESC"
         Else

@@ -32,8 +32,8 @@ Public Class admin_soft
             End While
             mydata.ReaderClose()
             mydata.NewSet()
-            ' On first load this lists class 1, not whatever the dropdown shows first.
-            mydata.Sql = "SELECT sid,classid,sname,sdate FROM download WHERE classid=1 ORDER BY sid DESC"
+            ' On first load this lists the class the dropdown shows first.
+            mydata.Sql = "SELECT sid,classid,sname,sdate FROM download WHERE classid=" & CStr(Val(Droclass.SelectedValue)) & " ORDER BY sid DESC"
             mydata.TableName = "download"
             mydata.Setset()
             Me.Datashow.DataSource = mydata.Getsetset

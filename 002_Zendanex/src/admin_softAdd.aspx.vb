@@ -97,6 +97,8 @@ Public Class admin_softAdd
                 Dim bytData(intLen) As Byte
                 hpf.InputStream.Read(bytData, 0, intLen)
                 Dim filename As String = Me.ClientID & Path.GetFileName(hpf.FileName)
+                ' Types the web server runs as pages or services are not saved into the site.
+                If Array.IndexOf(New String() {".aspx", ".asmx", ".ashx", ".asax", ".ascx", ".asa", ".asp", ".axd", ".config", ".rem", ".soap", ".svc"}, LCase(Path.GetExtension(filename))) <> -1 Then Throw New IOException
                 str = filename
                 Dim fs As New FileStream(Server.MapPath("~/" + myConst("softml") + "/" + filename), FileMode.Create)
                 fs.Write(bytData, 0, intLen)
@@ -194,6 +196,7 @@ Public Class admin_softAdd
         Catch exp As Exception
             bl.datalist.GetObjconn.Close()
             Response.Write("软件添加失败 错误信息:" & exp.Message)
+            Exit Sub
         End Try
 
         bl.oSet.Items("softnum") += 1

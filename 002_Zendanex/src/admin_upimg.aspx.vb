@@ -37,7 +37,7 @@ Public Class admin_upimg
             Dim theImg, thesltimg As Object 'System.Drawing.Image 
             ' Every saved file name starts with this stamp, and the saved file always gets .jpg
             ' whatever the uploaded format.
-            filenamehead = Now.ToString("yyMMddhhffffff")
+            filenamehead = Now.ToString("yyMMddHHmmssffff")
 
             ' With Chkonly set the full image is never saved, so only a thumbnail can result.
             If Me.Chkonly.Checked = True Then
@@ -73,6 +73,7 @@ Public Class admin_upimg
 
                     thesltimg = theNewImg.GetThumbnailImage(widthNew, longNew, n_arg, IntPtr.Zero)
                     thesltimg.Save(Server.MapPath(bl.oSet.Items("slt") + "/" + filenamehead + "t" + ".jpg"))
+                    thesltimg.Dispose()
                     theNewImg.Dispose()
                     Txtslt.Text = bl.oSet.Items("slt") + "/" + filenamehead + "t" + ".jpg"
                     ' Needs an opener window that defines SetTitleImg; the script is written into

@@ -498,7 +498,7 @@ Module bl
                     navstr.Append(row("classid"))
                     navstr.Append(">")
                     navstr.Append(row("class"))
-                    navstr.Append("</B></td></tr>")
+                    navstr.Append("</a></B></td></tr>")
 
                     '搜索
                     selects.Append("<OPTION value=")
@@ -544,7 +544,7 @@ Module bl
 endhere:
         Next
         navstr.Append("</table>")
-        selects.Append("</SELECT><INPUT class=inputbg maxLength=50 size=10 name=Keyword> <SCRIPT>function proLoadimg(){var i=new Image;i.src=pic/search_over.gif;}proLoadimg();</SCRIPT> <INPUT onmouseover=this.src=pic/search_over.gif onmouseout=this.src=pic/search.gif type=image alt=搜索 src = pic/search.gif align=absMiddle></TD></FORM></TR></TBODY></TABLE>")
+        selects.Append("</SELECT><INPUT class=inputbg maxLength=50 size=10 name=Keyword> <SCRIPT>function proLoadimg(){var i=new Image;i.src='pic/search_over.gif';}proLoadimg();</SCRIPT> <INPUT onmouseover=""this.src='pic/search_over.gif'"" onmouseout=""this.src='pic/search.gif'"" type=image alt=搜索 src = pic/search.gif align=absMiddle></TD></FORM></TR></TBODY></TABLE>")
 
         searchbarstr = selects.ToString
         strNavList = navstr.ToString

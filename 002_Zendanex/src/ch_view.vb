@@ -41,8 +41,8 @@ Public Class search
         Dim pages, pagesize, itemcounts As Integer
         itemcounts = fypagec.Tables(0).Rows.Count()
         pagesize = bl.oSet.Items("downpagesize") * 2
-        ' CInt of a missing page parameter gives 0, which is the first page.
-        pages = CInt(Request.QueryString("page"))
+        ' Val of a missing or non-numeric page parameter gives 0, which is the first page.
+        pages = Val(Request.QueryString("page"))
         Dim first As Integer
         ' Page count for the pager, e.g. 45 hits at a page size of 20 gives 45 \ 20 + 1 = 3 pages,
         ' and 40 hits gives 2.
@@ -119,7 +119,7 @@ Public Class softsearch
         Dim pages, pagesize, itemcounts As Integer
         itemcounts = fypagec.Tables(0).Rows.Count()
         pagesize = bl.oSet.Items("downpagesize") * 2
-        pages = CInt(Request.QueryString("page"))
+        pages = Val(Request.QueryString("page"))
         Dim first As Integer
         If itemcounts Mod pagesize = 0 Then
             first = itemcounts / pagesize
@@ -191,7 +191,8 @@ Public Class setstyle
 #End Region
 
     Private Sub Page_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
-        ' Needs a Referer header, because UrlReferrer is Nothing without one.
+        ' Without a Referer header the home page is shown.
+        If Request.UrlReferrer Is Nothing Then Response.Redirect("default.aspx")
         Response.Redirect(Request.UrlReferrer.AbsoluteUri)
     End Sub
 End Class

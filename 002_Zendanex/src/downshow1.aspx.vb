@@ -32,6 +32,7 @@ Public Class downshow1
         ri.Sql = "SELECT * FROM download WHERE sid=" & Val(Request.QueryString("id"))
         ri.TableName = "download"
         ri.Setset()
+        If ri.Getsetset.Tables(0).Rows.Count = 0 Then Server.Transfer("error.htm")
         softinfo = New Hashtable
         With ri.Getsetset.Tables(0)
             Dim dc As DataColumn

@@ -90,7 +90,8 @@ Public Class GuestBook
         ' --- 开始编辑留言 ---
         edittx = sset.Getsetset.Tables(0).Rows(0).Item("GuestImages")
         edittitle = sset.Getsetset.Tables(0).Rows(0).Item("GuestTitle")
-        editcontent = sset.Getsetset.Tables(0).Rows(0).Item("GuestContent")
+        ' The list's ItemCreated has already turned the row's content into HTML; the form gets the stored text.
+        editcontent = sset.Getsetset.Tables(0).Rows(0).Item("GuestContent", DataRowVersion.Original)
     End Sub
 
     Sub saveeditly()

@@ -106,7 +106,6 @@ Public Class reg
         oDataRead.SetInsertStr("school", Textyx.Text, True)
         oDataRead.SetInsertEnd()
         '数据库插入
-        Response.write("INSERT INTO member (" & oDataRead.GetInsertStr(True) & ") VALUES (" & oDataRead.GetInsertStr(False) & ")")
         If oDataRead.RunNow("INSERT INTO member (" & oDataRead.GetInsertStr(True) & ") VALUES (" & oDataRead.GetInsertStr(False) & ")") = False Then
             Laberror.Text = "注册失败," & oDataRead.ErrorMsg
             Exit Sub

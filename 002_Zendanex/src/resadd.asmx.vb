@@ -51,6 +51,7 @@ Public Class resadd
             addRead.Sql = "SELECT parentID FROM Aclass WHERE classID=" & Val(newslb)
             addRead.TableName = "Aclass"
             addRead.Setset()
+            If addRead.Getsetset.Tables(0).Rows.Count = 0 Then Return False
             Dim psid As Integer = CInt(addRead.Getsetset.Tables(0).Rows(0)(0))
             If psid = 0 Then psid = CInt(newslb)
             addRead.SetInsertBegin()

@@ -111,6 +111,7 @@ Public Class show
         Datashow.Sql = "SELECT * FROM article WHERE articleid = " & Val(Request.QueryString("id"))
         Datashow.TableName = "article"
         Datashow.Setset()
+        If Datashow.Getsetset.Tables(0).Rows.Count = 0 Then Server.Transfer("error.htm")
 
         newRow = Datashow.Getsetset.Tables(0).Rows(0)
 

@@ -29,7 +29,8 @@ Public Class WebMain1
     End Sub
 
     Sub StepPath()
-        Dim cid As Int16 = Request.QueryString.Get("cid")
+        Dim cid As Int16
+        Int16.TryParse(Request.QueryString.Get("cid"), cid)
         Dim dRow As DataRow
         Dim dTable As DataTable
         dTable = bl.StepSet.Getsetset.Tables(0)

@@ -186,6 +186,7 @@ Public Class AdminTests
         Using b As New Browser(site)
             Login(b)
             Dim html As String = b.Get("admin_softAdd.aspx")
+            Assert.Contains("上传失败!", Upload(b, "admin_softAdd.aspx", html, Inputs(html, "Btnup", "上传"), Text.Encoding.ASCII.GetBytes("PK"), "tool.aspx"))
             html = Upload(b, "admin_softAdd.aspx", html, Inputs(html, "Btnup", "上传"), Text.Encoding.ASCII.GetBytes("PK"), "tool.zip")
             Dim f = Inputs(html, "Textsname", "测试工具", "Textsbig", "2KB", "Textsinfo", "测试用的工具。", "Btnenter", "提交")
             Assert.Equal("本地下载1", f("Textaddinfo1"))
@@ -212,6 +213,7 @@ Public Class AdminTests
             Assert.Contains("请问如何下载", found)
             Assert.DoesNotContain("网站不错", found)
             Assert.DoesNotContain("给站长的话", b.Get("admin_guestbook.aspx?action=del&id=2"))
+            Assert.Contains("搜索留言", b.Get("admin_guestbook.aspx?action=user"))
         End Using
     End Sub
 

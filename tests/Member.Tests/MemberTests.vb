@@ -47,7 +47,7 @@ Public Class MemberTests
             Assert.Contains("欢迎 lisi", LogIn(first, "lisi", "lisi01"))
             ' A new session that brings only the login cookie.
             b.Cookies.Add(first.Cookies.GetCookies(New Uri(site.Url("")))("zendanex"))
-            Assert.Contains("添加留言成功", b.Post("guestbook.aspx?action=savewrite", Message("lisi", "会员来了", "会员的留言")))
+            Assert.Contains("添加留言成功", b.Post("guestbook.aspx?action=savewrite", Message("lisi", "会员来了", "[b]会员的留言[/b]")))
             Dim list As String = b.Get("guestbook.aspx")
             Assert.Contains("lisi [会员] (酷哥)", list)
             Dim id As String = Regex.Match(list, "action=edit&guestid=(\d+)").Groups(1).Value
@@ -58,7 +58,9 @@ Public Class MemberTests
             Dim found As String = b.Post("guestbook.aspx", New Dictionary(Of String, String) From {{"keyword", "会员的"}})
             Assert.Contains("会员来了", found)
             Assert.DoesNotContain("新会员报到", found)
-            Assert.Contains("<input name=""GuestTitle"" value=""会员来了"">", b.Get("guestbook.aspx?action=edit&guestid=" & id))
+            Dim form As String = b.Get("guestbook.aspx?action=edit&guestid=" & id)
+            Assert.Contains("<input name=""GuestTitle"" value=""会员来了"">", form)
+            Assert.Contains(">[b]会员的留言[/b]</textarea>", form)
             Dim edit As New Dictionary(Of String, String) From {{"GuestTitle", "改过的标题"}, {"Image", "2"}, {"GuestFace", "1"}, {"GuestIsPrivate", "False"}, {"GuestContent", "改过的内容<BR>第二行"}}
             Assert.Contains("修改留言成功", b.Post("guestbook.aspx?action=saveedit&id=" & id, edit))
             list = b.Get("guestbook.aspx")

@@ -54,6 +54,8 @@ Public Class TunedSiteTests
                 Assert.Contains("<img src=""pic/bullet2.gif"">", r.Content.ReadAsStringAsync().Result)
             End Using
             Assert.Contains("<img src=""pic/bullet2.gif"">", b.Get("nowlogin.aspx"))
+            b.Get("setstyle.aspx?style=2")
+            Assert.Equal("/default.aspx", b.LastUrl.AbsolutePath)
         End Using
     End Sub
 End Class

@@ -28,6 +28,15 @@ Public Class DataReadTests
     End Sub
 
     <Fact>
+    Public Sub FailedFillLeavesItsErrorMessage()
+        Dim d As New Zendanex.DataRead
+        d.Sql = "SELECT nosuchcolumn FROM article"
+        d.TableName = "t"
+        d.Setset()
+        Assert.Contains("nosuchcolumn", d.ErrorMsg)
+    End Sub
+
+    <Fact>
     Public Sub ParameterisedInsertIsReadBack()
         Dim d As New Zendanex.DataRead
         d.Sql = "SELECT 1"

@@ -54,13 +54,17 @@ Public Class ToolTests
                 form.oSet = New tools.Settings(file)
                 form.oSet.Items("add1") = "http://a.example/service/resadd.asmx"
                 Dim offered As String() = {}
-                ' Answers the address dialog: notes what it offers, types the site's address, confirms.
+                Dim caption As String = Nothing
+                ' Answers the address dialog: notes what it offers, types the site's address, confirms;
+                ' notes a message box's caption and closes it.
                 AddHandler timer.Tick, Sub()
+                                           Dim box As Form = Application.OpenForms.Cast(Of Form)().FirstOrDefault(Function(f) f.GetType().Name = "MessageBoxForm")
+                                           If box IsNot Nothing Then caption = box.Text : box.Close() : Return
                                            Dim dialog As Form = Application.OpenForms.OfType(Of tools.FrmLogin)().FirstOrDefault()
                                            If dialog Is Nothing Then Return
-                                           Dim box As ComboBox = dialog.Controls("Comadds")
-                                           offered = box.Items.Cast(Of String)().ToArray()
-                                           box.Text = site.Url("service/resadd.asmx")
+                                           Dim adds As ComboBox = dialog.Controls("Comadds")
+                                           offered = adds.Items.Cast(Of String)().ToArray()
+                                           adds.Text = site.Url("service/resadd.asmx")
                                            CType(dialog.Controls("BtnEnter"), Button).PerformClick()
                                        End Sub
                 timer.Start()
@@ -70,6 +74,14 @@ Public Class ToolTests
                 open.Invoke(form, {Nothing, EventArgs.Empty})
                 Assert.Equal({"http://a.example/service/resadd.asmx", site.Url("service/resadd.asmx")}, offered)
                 Assert.Null(New tools.Settings(file).Items("add3"))
+                ' A post that cannot reach the server shows the failure message.
+                For Each box As String In {"Textuser", "Textpwd", "Textnewstitle", "Textabout", "Textjj", "Textcontent"}
+                    form.Controls.Find(box, True)(0).Text = "admin"
+                Next
+                Dim service As tools.resadd.resadd = GetType(tools.Frmmain).GetField("myadd", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(form)
+                service.Url = "http://127.0.0.1:1/service/resadd.asmx"
+                GetType(tools.Frmmain).GetMethod("Btnsubmit_Click", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(form, {Nothing, EventArgs.Empty})
+                Assert.Equal("添加失败！", caption)
             End Using
         Finally
             IO.File.Delete(file)
