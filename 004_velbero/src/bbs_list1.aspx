@@ -12,10 +12,10 @@
 <ItemTemplate>
 <tr class="tdbg">
 <td><img src="<%# GetTopicImage(Eval("istop").ToString(), Eval("isbest").ToString()) %>"></td>
-<td><%# GetOpenImgHtml(Eval("Child").ToString(), Eval("TopicID").ToString()) %> <a href="bbs_view.aspx?board_id=<%# Eval("BoardID") %>&topic_id=<%# Eval("TopicID") %>"><%# Eval("Title") %></a></td>
-<td><%# Eval("PostUserName") %></td>
+<td><%# GetOpenImgHtml(Eval("Child").ToString(), Eval("TopicID").ToString()) %> <a href="bbs_view.aspx?board_id=<%# Eval("BoardID") %>&topic_id=<%# Eval("TopicID") %>"><%# Server.HtmlEncode(Eval("Title").ToString()) %></a></td>
+<td><%# Server.HtmlEncode(Eval("PostUserName").ToString()) %></td>
 <td><%# Eval("Child") %>/<%# Eval("hits") %></td>
-<td><%# Eval("LastPostTime") %> | <%# GetLastPostUser(Eval("LastPost").ToString()) %></td>
+<td><%# Eval("LastPostTime") %> | <%# Server.HtmlEncode(GetLastPostUser(Eval("LastPost").ToString())) %></td>
 </tr>
 <tr id="topicTR<%# Eval("TopicID") %>" style="display:none"><td></td><td colspan="4" id="topicTD<%# Eval("TopicID") %>"></td></tr>
 </ItemTemplate>

@@ -138,16 +138,16 @@ function loadChildBBS(topic_id){
 				Response.Write("&id=");
 				Response.Write(lastpost[1].ToString());
 				Response.Write("&page=1>");
-				Response.Write(dr.Reader["Title"].ToString());
+				Response.Write(Server.HtmlEncode(dr.Reader["Title"].ToString()));
 				Response.Write("</a>");
 				Response.Write("</td><td align=center>");
-				Response.Write(dr.Reader["PostUserName"].ToString());
+				Response.Write(Server.HtmlEncode(dr.Reader["PostUserName"].ToString()));
 				Response.Write("</td><td align=center>");
 				Response.Write(dr.Reader["Child"].ToString());
 				Response.Write("</td> <td align=center>");
 				Response.Write(dr.Reader["hits"].ToString());
 				Response.Write("</td><td>");
-				Response.Write(lastpost[2].ToString() + " | " + lastpost[0].ToString());
+				Response.Write(lastpost[2].ToString() + " | " + Server.HtmlEncode(lastpost[0].ToString()));
 				Response.Write("</td></tr>");
 			}
 			dr.ReaderClose();

@@ -2,7 +2,7 @@
 <%@ Register TagPrefix="dlls" Namespace="dlls.controls" Assembly="dlls" %>
 <%@ Import Namespace="System.Data" %>
 <html>
-<head><meta charset="utf-8"><title><%= TopicTitle %></title>
+<head><meta charset="utf-8"><title><%= Server.HtmlEncode(TopicTitle) %></title>
 <script language="javascript">
 function playSound(n)
 {
@@ -12,7 +12,7 @@ function playSound(n)
 <body>
 <form id="Form1" runat="server">
 <dlls:UserPanel id="UserPanel1" runat="server" />
-<a href="bbs_index.aspx">论坛首页</a> &gt;&gt; <a href="bbs_list.aspx?boardid=<%= MarginID %>">返回主题列表</a> &gt;&gt; <%= TopicTitle %> (查看 <%= HitCnt %> 次)
+<a href="bbs_index.aspx">论坛首页</a> &gt;&gt; <a href="bbs_list.aspx?boardid=<%= MarginID %>">返回主题列表</a> &gt;&gt; <%= Server.HtmlEncode(TopicTitle) %> (查看 <%= HitCnt %> 次)
 <dlls:UserPanel id="UserPanel2" runat="server" />
 <div><a href="<%= PreUrl %>">上一主题</a> <a href="<%= NexUrl %>">下一主题</a></div>
 <dlls:PageCtl id="PageCtl2" runat="server" />
@@ -23,14 +23,14 @@ function playSound(n)
 <td valign="top" width="150">
 <asp:Repeater runat="server" DataSource='<%# ((DataRowView)Container.DataItem).CreateChildView("postusr") %>'>
 <ItemTemplate>
-<b><%# Eval("name") %></b><br>
+<b><%# Server.HtmlEncode(Eval("name").ToString()) %></b><br>
 <img src="<%# GetPicture(Eval("sex").ToString(), Eval("isOnline").ToString()) %>"><br>
 <img src="<%# GetLevelImage(Eval("article_cnt").ToString()) %>"><br>
 文章：<%# Eval("article_cnt") %>
 </ItemTemplate>
 </asp:Repeater>
 </td>
-<td valign="top"><b><%# Eval("Topic") %></b> <%# Eval("DateAndTime") %><hr><%# ToHTML(Eval("Body").ToString()) %></td>
+<td valign="top"><b><%# Server.HtmlEncode(Eval("Topic").ToString()) %></b> <%# Eval("DateAndTime") %><hr><%# ToHTML(Eval("Body").ToString()) %></td>
 </tr>
 </ItemTemplate>
 <FooterTemplate></table></FooterTemplate>

@@ -7,6 +7,7 @@ namespace velbero
 {
 	public class dataread
 	{
+		[ThreadStatic]
 		public static string ErrorMsg;
 		private string _sql;
 		private string _table;

@@ -1,5 +1,6 @@
 using System;
 using System.Text;
+using System.Web;
 using System.Web.UI;
 
 using dlls;
@@ -40,7 +41,7 @@ namespace velbero
 				{
 					while(dr.Read())
 					{
-						t = dr.GetString(0);
+						t = HttpUtility.HtmlEncode(dr.GetString(0));
 						html += string.Format(
 							"<tr>"+
 								"<td width=50 height=25>&nbsp;</td>"+

@@ -42,12 +42,12 @@ namespace velbero
 		{
 			if(maxCols <= 0)
 				return "";
-			maxCols = 12;
 			string html = "<table border=0 cellPadding=0 cellSpacing=0  align=left>";
 			try
 			{
 				int cols = 0;
 				html += "<tr>";
+				lock(dlls.sys.COnlineLocator.OnUser)
 				foreach(DataRow r in dlls.sys.COnlineLocator.OnUser.Rows)
 				{
 					if(r["boardid"].ToString() != pos.ToString())

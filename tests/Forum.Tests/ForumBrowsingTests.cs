@@ -78,6 +78,7 @@ public partial class ForumTests : IClassFixture<Site>
 			Assert.Contains("页次：2/2", second);
 			Assert.Contains(">paged 12</a>", second);
 			Assert.DoesNotContain(">paged 1</a>", second);
+			Assert.Contains("页次：1/2", GuestGet("bbs/bbs_list.aspx?boardid=3&kvpage=x"));
 		}
 	}
 
@@ -96,6 +97,18 @@ public partial class ForumTests : IClassFixture<Site>
 			member.Get("bbs/bbs_list.aspx?boardid=3");
 			Assert.Contains("上共有<B> 0</B> 位会员 <B>2</B> 位客人", GuestGet("bbs/bbs_list.aspx?boardid=5"));
 		}
+	}
+
+	[Fact]
+	public void TitlesNamesAndRepliesShowAsTextNotMarkup()
+	{
+		site.Sql("INSERT INTO bbs_topic (TopicID, BoardID, Title, PostUserName, Child) VALUES (500, 4, '<b>x</b>', '<b>y</b>', 1);" +
+			"INSERT INTO bbs_bbs1 (RootID, ParentID, postuserid, Topic, Body) VALUES (500, 500, 1, 'r', 'first <b>z</b>');");
+		string list = GuestGet("bbs/bbs_list.aspx?boardid=4");
+		Assert.Contains(">&lt;b&gt;x&lt;/b&gt;</a></td>\n<td>&lt;b&gt;y&lt;/b&gt;</td>", list);
+		Assert.DoesNotContain("<b>x</b>", GuestGet("bbs/bbs_view.aspx?board_id=4&topic_id=500"));
+		Assert.DoesNotContain("<b>x</b>", GuestGet("bbs/margin.aspx?margin_id=4&topic_id=500"));
+		Assert.Contains("first \\u0026lt;b\\u0026gt;z", GuestGet("bbs/loadchildbbs.aspx?topic_id=500&td=t"));
 	}
 
 	[Fact]

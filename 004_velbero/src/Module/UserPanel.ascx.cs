@@ -63,7 +63,7 @@ namespace velbero.Module
 
 		private string GetTopicPosition(int iTopic)
 		{
-			return string.Format(" >> {0}",topicLoc.GetTopicTitle(iTopic));
+			return string.Format(" >> {0}",Server.HtmlEncode(topicLoc.GetTopicTitle(iTopic)));
 		}
 		#region Web 窗体设计器生成的代码
 		override protected void OnInit(EventArgs e)

@@ -40,9 +40,9 @@ namespace velbero.template
 					Response.Write(appsettings.sysdata.Items["board3"].ToString());
 					Response.Write("<img src=pic/forum_nonews.gif>");
 					Response.Write(appsettings.sysdata.Items["board4"].ToString());
-					Response.Write(lastpost[3].ToString());
+					Response.Write(Server.HtmlEncode(lastpost[3].ToString()));
 					Response.Write(appsettings.sysdata.Items["board5"].ToString());
-					Response.Write(lastpost[0].ToString());
+					Response.Write(Server.HtmlEncode(lastpost[0].ToString()));
 					Response.Write(appsettings.sysdata.Items["board6"].ToString());
 					Response.Write(lastpost[2].ToString());
 					Response.Write(appsettings.sysdata.Items["board7"].ToString());

@@ -223,10 +223,11 @@ namespace dlls.bbs
 			CBBS rtn = new CBBS();
 
 			string strSql = "select [user_id],[title],[content],[postdate],[istopic],[face] from [bbs] where [id]=" + iID.ToString();
+			OleDbDataReader odr = null;
 			try
 			{
 				OleDbCommand cmd = new OleDbCommand(strSql, CDatabase.Connect);
-				OleDbDataReader odr = cmd.ExecuteReader();
+				odr = cmd.ExecuteReader();
 				if (odr.Read())
 				{
 					rtn.ID = iID;
@@ -237,11 +238,15 @@ namespace dlls.bbs
 					rtn.IsTopic = odr.GetBoolean(4);
 					rtn.Face = odr.GetString(5);
 				}
-				odr.Close();
 			}
 			catch (OleDbException oe)
 			{
 				this.ErrorMessage = oe.Message;
+			}
+			finally
+			{
+				if (odr != null)
+					odr.Close();
 			}
 			return rtn;
 		}

@@ -16,6 +16,7 @@ namespace dlls.bbs
 		{
 			CSqlStrBuilder scb = new CSqlStrBuilder(CDatabase.DBType, SqlAction.Update, 
 				this.MasterTable, string.Format("[boardid]={0}", iID));
+			scb.AddStr("TopicNum", "TopicNum", "+", 1);
 			scb.AddStr("PostNum", "PostNum", "+", 1);
 			scb.AddStr("LastPost", userName + "$" + 		topicID + "$" + 		DateTime.Now + "$" + 		title + "$$1$1$2");
 			this.ExecuteNonQuery(scb.SqlString);

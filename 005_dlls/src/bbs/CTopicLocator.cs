@@ -216,7 +216,7 @@ namespace dlls.bbs
 				strSql = string.Format("select topic_id,count(*) as child_cnt from [bbs] where topic_id in ({0}) group by topic_id", strIDs);
 				odda = new OleDbDataAdapter(strSql, CDatabase.Connect);
 				odda.Fill(ret, "childcnt");
-				ret.Relations.Add("child", ret.Tables["topic"].Columns["id"],ret.Tables["childcnt"].Columns["TopicID"]);
+				ret.Relations.Add("child", ret.Tables["topic"].Columns["id"],ret.Tables["childcnt"].Columns["topic_id"]);
 			}
 			catch (OleDbException oe)
 			{

@@ -234,7 +234,7 @@ namespace dlls.controls
 <table cellspacing=1 cellpadding=0 align=Center border=0 style=""width:100%;"">
 	<tr>
 	<td height=25>
-		目前 " + statsDescription + @" 上共有<B> " 
+		目前 " + HttpUtility.HtmlEncode(statsDescription) + @" 上共有<B> " 
 				+registCnt+ @"</B> 位会员 <B>"
 				+guestCnt+ @"</B> 位客人[ <span loaded=""false"" style=""CURSOR: hand"" " +@"id=""kvOnLineUserListBtn"" onclick=""javascript:kvOnLineUserBtnClick();"">详细列表</span> ]
 	</td>
@@ -253,9 +253,6 @@ namespace dlls.controls
 		}
 		private string GetStringStr(string strFrameUrl,int pos)
 		{
-			// MaxCols is reset to 12 on every call, so any value set through the property never
-			// reaches the frame URL.
-			maxCols=12;
 			return @"
 <script language=javascript>
 <!--

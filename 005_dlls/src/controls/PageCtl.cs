@@ -94,9 +94,10 @@ namespace dlls.controls
 						currentUrl=HttpContext.Current.Request.RawUrl;
 					// Removes any existing kvpage=<digits> pair, in either the ?kvpage= or
 					// &kvpage= form, so pageUrl can append a fresh one without duplicating it.
-					string sReg="\\?kvpage=[\\d]+";
+					// A leading ?kvpage= pair leaves its '?' to the parameters that follow it.
+					string sReg="\\?kvpage=[\\d]+&?";
 					Regex r=new Regex(sReg, RegexOptions.IgnoreCase);
-					currentUrl=r.Replace(currentUrl, "");
+					currentUrl=r.Replace(currentUrl, "?").TrimEnd('?');
 					sReg="&kvpage=[\\d]+";
 					r=new Regex(sReg, RegexOptions.IgnoreCase);
 					currentUrl=r.Replace(currentUrl, "");
@@ -363,11 +364,10 @@ function kvCtlLibPageScriptKeyEnter(cnEvent)
 					//就地取pageNo
 					//query字符串推测
 					string kvPage=HttpContext.Current.Request.QueryString[pageQueryString];
-					// With no kvpage in the query string, the control starts on page 1.
-					if (kvPage==null)
+					// With no kvpage in the query string, or one that is not a number, the control
+					// starts on page 1.
+					if (kvPage==null || !Int32.TryParse(kvPage,out pageNo))
 						pageNo=1;
-					else
-						pageNo=Int32.Parse(kvPage);
 				}
 		}
 		#endregion

@@ -66,7 +66,7 @@ namespace dlls.controls
 		"              <TD vAlign=top> <TABLE width=\"100%\" height=\"100%\" border=0 cellPadding=0 cellSpacing=1>\r\n"+ 
 		"                  <TBODY>\r\n"+ 
 		"                    <TR> \r\n"+ 
-		"                      <TD vAlign=top> <TABLE style='COLOR: #006633; FONT-FAMILY: \"宋体\"; BACKGROUND-COLOR: #255BFFE' cellSpacing=0 cellPadding=0 width=\"100%\" \r\n"+
+		"                      <TD vAlign=top> <TABLE style='COLOR: #006633; FONT-FAMILY: \"宋体\"; BACKGROUND-COLOR: #255BFE' cellSpacing=0 cellPadding=0 width=\"100%\" \r\n"+
 						"            border=0>\r\n"+ 
 		"                          <TBODY>\r\n"+ 
 		"                            <TR> \r\n"+ 

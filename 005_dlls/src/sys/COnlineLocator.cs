@@ -39,14 +39,17 @@ namespace dlls.sys
 		public int Add(CUser usr,int iPos,string stats,string curUrl)
 		{
             HttpBrowserCapabilities bc = HttpContext.Current.Request.Browser;
-            if (SysMemory.oset["sitenum"].ToString() == null)
-                SysMemory.oset["sitenum"] = 1;
-                SysMemory.oset["sitenum"] = int.Parse(SysMemory.oset["sitenum"].ToString()) + 1;
-                OnUser.AddonlineRow(curUrl, "", iPos, bc.Platform.ToString(), 
-                                    (double)int.Parse(SysMemory.oset["sitenum"].ToString()), 
-                                    HttpContext.Current.Request.ServerVariables["Remote_Addr"], 
-                                    DateTime.Now ,DateTime.Now,stats,"来宾",0,0,usr.ID,usr.Name);
-                return int.Parse(SysMemory.oset["sitenum"].ToString()); 
+            lock (OnUser)
+            {
+                if (SysMemory.oset["sitenum"].ToString() == null)
+                    SysMemory.oset["sitenum"] = 1;
+                    SysMemory.oset["sitenum"] = int.Parse(SysMemory.oset["sitenum"].ToString()) + 1;
+                    OnUser.AddonlineRow(curUrl, "", iPos, bc.Platform.ToString(), 
+                                        (double)int.Parse(SysMemory.oset["sitenum"].ToString()), 
+                                        HttpContext.Current.Request.ServerVariables["Remote_Addr"], 
+                                        DateTime.Now ,DateTime.Now,stats,"来宾",0,0,usr.ID,usr.Name);
+                    return int.Parse(SysMemory.oset["sitenum"].ToString()); 
+            }
 		}
 
 		/// <summary>
@@ -69,6 +72,7 @@ namespace dlls.sys
 		public  int UpdateByOnlineID(CUser usr,int iPos,string stats,string curUrl)
 		{
             HttpBrowserCapabilities bc = HttpContext.Current.Request.Browser;
+            lock (OnUser)
             foreach (DataRow rs in OnUser.Rows)
             {
                     if((double)rs["id"] == usr.OnlineID)
@@ -87,6 +91,7 @@ namespace dlls.sys
 
 		public int UpdateByUserID(CUser usr)
 		{
+            lock (OnUser)
             foreach (DataRow rs in OnUser.Rows)
             {
                 if ((int)rs["userid"] == usr.ID)
@@ -106,6 +111,7 @@ namespace dlls.sys
 		/// <param name="minute">设定的超时时间</param>
 		public void KickByTime(int minute)
 		{
+            lock (OnUser)
             if (OnUser.Rows.Count != 0)
             {
                 TimeSpan ts = new TimeSpan(0,minute, 0);
@@ -126,6 +132,7 @@ namespace dlls.sys
 		/// <param name="userID">踢下线的用户</param>
 		public void KickByUserID(int userID)
 		{
+            lock (OnUser)
             foreach (DataRow r in OnUser.Rows)
             {
                 if ((int)r["userid"] == userID)
@@ -155,6 +162,7 @@ namespace dlls.sys
 		/// <returns>true-在线，false-不在线</returns>
 		public bool IsOnline(int usrID)
 		{
+            lock (OnUser)
             foreach(DataRow r in OnUser.Rows)
             {
                 if((int)r["userid"]==usrID)
@@ -170,6 +178,7 @@ namespace dlls.sys
 		public int GetUserCount()
 		{
             int i=0;
+            lock (OnUser)
             foreach(DataRow r in OnUser.Rows)
             {
                 if((int)r["userid"]!=0)
@@ -185,6 +194,7 @@ namespace dlls.sys
 		public int GetUserCount(int iPos)
 		{
             int i=0 ;
+            lock (OnUser)
             foreach(DataRow r in OnUser.Rows)
             {
                 if((int)r["boardid"]==iPos&&r["userid"].ToString ()!="0")
@@ -200,6 +210,7 @@ namespace dlls.sys
 		public int GetGuestCount()
 		{
 			int i=0;
+            lock (OnUser)
             foreach (DataRow r in OnUser.Rows)
             {
                 if ((int)r["userid"] == 0)
@@ -215,6 +226,7 @@ namespace dlls.sys
 		public int GetGuestCount(int iPos)
 		{
             int i = 0;
+            lock (OnUser)
             foreach (DataRow r in OnUser.Rows)
             {
                 if ((int)r["boardid"] == iPos&&r["userid"].ToString ()=="0" )

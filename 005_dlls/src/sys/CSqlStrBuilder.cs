@@ -12,8 +12,8 @@ namespace dlls.sys
         private string StrValue;
         private string StrWhereCode;
         private string MainTable;
-        private string DateTimeSplit;
-        private DatabaseType ServiceType;
+        private string DateTimeSplit=CDatabase.DBType==DatabaseType.SQL ? "'" : "#";
+        private DatabaseType ServiceType=CDatabase.DBType;
 
         public string SqlString
         {
@@ -54,6 +54,7 @@ namespace dlls.sys
                     DateTimeSplit="#";
                     break;
             }
+            ServiceType=dbType;
             Action=sqlAct;
             StrField="";
             StrValue="";
@@ -213,7 +214,7 @@ namespace dlls.sys
 
         public void AddStr(string strField, bool bValue)
         {
-            string s=bValue.ToString();
+            string s=ServiceType==DatabaseType.SQL ? (bValue ? "1" : "0") : bValue.ToString();
             switch(Action)
             {
                 case SqlAction.Insert:

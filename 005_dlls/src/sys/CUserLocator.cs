@@ -27,7 +27,7 @@ namespace dlls.sys
 			CSqlStrBuilder sqlBuilder=new CSqlStrBuilder (CDatabase.DBType ,SqlAction.Insert ,MasterTable ,""); 
 
 			sqlBuilder.AddStr ("[name]",name);
-			sqlBuilder.AddStr ("[Password]",Encrypt.MD5(password));
+			sqlBuilder.AddStr ("[Password]",Encrypt.MD5(password).ToUpper());
 			sqlBuilder.AddStr ("[sex]",sex);
 			sqlBuilder.AddStr ("[email]",email);
 			sqlBuilder.AddStr ("[等级]","初手上路");
@@ -193,9 +193,9 @@ namespace dlls.sys
 				ErrorMessage="该用户不存在";
 				return false;
 			}
-			else if(Encrypt.MD5(oldPass)==(string)o)
+			else if(Encrypt.MD5(oldPass).ToUpper()==(string)o)
 			{
-				sql=string.Format ("update {0} set [password] = '{1}' where [id] = {2}" ,MasterTable ,Encrypt.MD5(newPass),usr.ID);
+				sql=string.Format ("update {0} set [password] = '{1}' where [id] = {2}" ,MasterTable ,Encrypt.MD5(newPass).ToUpper(),usr.ID);
 				int cnt=ExecuteNonQuery (sql);
 				if(cnt==0)
 				{

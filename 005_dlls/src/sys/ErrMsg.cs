@@ -22,26 +22,29 @@ namespace dlls.sys
 		{
 			set
 			{	
-				i++;
-
-				if(msg.Count==10)
+				lock(msg)
 				{
-					msg.RemoveAt(0);
-					info.RemoveAt(0);
+					i++;
+
+					if(msg.Count==10)
+					{
+						msg.RemoveAt(0);
+						info.RemoveAt(0);
+					}
+
+					string s_Source = value.Source;		//取出异常的源
+					string s_StackTrace = value.StackTrace;	//取出异常堆栈
+					string s_MethodName = value.TargetSite.Name ;	//取出异常方法
+					string s_HelpLink=value.HelpLink;
+					string s_Request=HttpContext.Current.Request.Url.ToString() ;	//取出错误页面
+
+					string strErrorMessage = 
+						"<B>异常信息：{0}</B> <br> 异常源：{1} <br> 堆栈：{2} <br> 方法名称：{3} <br> 请求地址：{4} <br> 帮助文件信息：{5}";
+					string strInfo=string.Format(strErrorMessage,HttpUtility.HtmlEncode(value.Message),HttpUtility.HtmlEncode(s_Source),HttpUtility.HtmlEncode(s_StackTrace),HttpUtility.HtmlEncode(s_MethodName),HttpUtility.HtmlEncode(s_Request),HttpUtility.HtmlEncode(s_HelpLink));
+					msg.Add (value.Message );
+					info.Add (s_Request);
+					WriteMsg(strInfo);
 				}
-
-				string s_Source = value.Source;		//取出异常的源
-				string s_StackTrace = value.StackTrace;	//取出异常堆栈
-				string s_MethodName = value.TargetSite.Name ;	//取出异常方法
-				string s_HelpLink=value.HelpLink;
-				string s_Request=HttpContext.Current.Request.Url.ToString() ;	//取出错误页面
-
-				string strErrorMessage = 
-					"<B>异常信息：{0}</B> <br> 异常源：{1} <br> 堆栈：{2} <br> 方法名称：{3} <br> 请求地址：{4} <br> 帮助文件信息：{5}";
-				string strInfo=string.Format(strErrorMessage,value.Message,s_Source,s_StackTrace,s_MethodName,s_Request,s_HelpLink);
-				msg.Add (value.Message );
-				info.Add (s_Request);
-				WriteMsg(strInfo);
 			}
 		}
 
@@ -50,6 +53,7 @@ namespace dlls.sys
 			get
 			{
 				string str="";
+				lock(msg)
 				foreach(string s in msg)
 				{
 					str+=s+"\n";
@@ -58,11 +62,19 @@ namespace dlls.sys
 			}
 			set
 			{
-				i++;
-				msg.Add (value);
-				string s_Request=HttpContext.Current.Request.Url.ToString() ;	//取出错误页面
-				info.Add(s_Request	);
-				Global.WindowAlert(string.Format("{0} [{1}]",value,s_Request));	//显示错误
+				lock(msg)
+				{
+					i++;
+					if(msg.Count==10)
+					{
+						msg.RemoveAt(0);
+						info.RemoveAt(0);
+					}
+					msg.Add (value);
+					string s_Request=HttpContext.Current.Request.Url.ToString() ;	//取出错误页面
+					info.Add(s_Request	);
+					Global.WindowAlert(string.Format("{0} [{1}]",value,s_Request));	//显示错误
+				}
 			}
 		}
 		

@@ -27,7 +27,7 @@ namespace dlls.sys
 		public static void WindowAlert(string strAlert)
 		{
 			HttpContext cx=HttpContext.Current ;
-			cx.Response.Write ("<script language=javascript>window.alert('"+strAlert+"')</script>");
+			cx.Response.Write ("<script language=javascript>window.alert('"+HttpUtility.JavaScriptStringEncode(strAlert)+"')</script>");
 		}
 
 		public static void WindowHistory(bool IsGoBack)

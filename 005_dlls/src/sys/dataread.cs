@@ -11,6 +11,7 @@ namespace dlls.sys
 	public class dataread
 	{
 
+		[ThreadStatic]
 		public static string ErrorMsg;
 
 
