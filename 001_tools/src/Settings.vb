@@ -84,8 +84,7 @@ Public Class Settings
     ' Purpose: This method uses the XmlTextReader to retrieve information from the settings file
     Public Sub loadreader()
 
-        ' A duplicate element name makes Add throw, which silently stops loading and keeps only
-        ' the entries read before it.
+        ' A repeated element name keeps the value of the last one.
         Me.m_oitems = New Hashtable
 
         Dim obj_xmltextreader As XmlTextReader
@@ -99,7 +98,7 @@ Public Class Settings
                         If Not (obj_xmltextreader.Name = "appsettings") Then
                             ' An element with no text keeps Nothing as its value, whereas LoadDom
                             ' stores "".
-                            Me.m_oitems.Add(obj_xmltextreader.Name, Nothing)
+                            Me.m_oitems.Item(obj_xmltextreader.Name) = Nothing
                             sKey = obj_xmltextreader.Name
                         End If
 
@@ -123,16 +122,16 @@ Public Class Settings
         ' Nothing.
         Me.m_oitems = New Hashtable
         Dim obj_xmldoc As New XmlDocument
-        Dim xNode As XmlElement
+        Dim xNode As XmlNode
 
         Try
             obj_xmldoc.Load(Me.FileName)
 
-            ' A first child that is not an element, such as a comment, fails the cast and ends
-            ' loading.
+            ' Children that are not elements, such as comments, are skipped; a repeated element
+            ' name keeps the value of the last one.
             xNode = obj_xmldoc.DocumentElement.FirstChild
             While Not IsNothing(xNode)
-                Me.m_oitems.Add(xNode.Name, xNode.InnerText)
+                If xNode.NodeType = XmlNodeType.Element Then Me.m_oitems.Item(xNode.Name) = xNode.InnerText
                 xNode = xNode.NextSibling
             End While
 

@@ -74,7 +74,7 @@ Public Class [Global]
 		Dim s As String = Request.FilePath.Substring(Request.FilePath.LastIndexOfAny("/") + 1)
 		s = s.ToLower
 		If dlls.sys.SysMemory.pagelist.IndexOf(s) = -1 Then
-			Dim span As TimeSpan = System.DateTime.Now.Subtract(bl.pagespan)
+			Dim span As TimeSpan = System.DateTime.Now.Subtract(CDate(Context.Items("pagespan")))
 			Response.Write("<TABLE class=twidth cellSpacing=0 cellPadding=0  border=0 align=center><TR><TD><br><P align=center>")
 			Response.Write(bl.oSet.Items("foot"))
 			Response.Write("<br>Copyright (C) Zendanex.net 2003  页面执行时间：")
@@ -87,7 +87,7 @@ Public Class [Global]
 	End Sub
 
 	Private Sub Global_BeginRequest(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.BeginRequest
-		bl.pagespan = System.DateTime.Now
+		Context.Items("pagespan") = System.DateTime.Now
 	End Sub
 
     Private Sub Global_AcquireRequestState(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.PostAcquireRequestState

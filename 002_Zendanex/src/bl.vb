@@ -18,10 +18,10 @@ Module bl
     Public ClassNum As New Hashtable '所有大类
     Public Cparent As New Hashtable
 
-    Public ClassHot As New Hashtable(20)  '各栏最热信息(条数)
-    Public FPage As New Hashtable(20)  '各栏总页数
+    Public ClassHot As Hashtable = Hashtable.Synchronized(New Hashtable(20))  '各栏最热信息(条数)
+    Public FPage As Hashtable = Hashtable.Synchronized(New Hashtable(20))  '各栏总页数
 
-    Public ImgFPage As New Hashtable(10)
+    Public ImgFPage As Hashtable = Hashtable.Synchronized(New Hashtable(10))
     Public Cname As New Hashtable(20)
 
     Public stylecount As New Hashtable(10)  '不同类级别的样式
@@ -31,7 +31,7 @@ Module bl
     '-----------------------------------------------
     Public ItemListnum(20) As String   'Array'首页各排列条数
 
-    Public LangMain As New Hashtable(2) '语言的存放点
+    Public LangMain As Hashtable = Hashtable.Synchronized(New Hashtable(2)) '语言的存放点
 
     Public Regplace As New Regex("'") '要过滤的字符/先定义，线程安全
 

@@ -51,7 +51,10 @@ namespace velbero
 				}
 
 			}
-			catch{}
+			catch(Exception ex)
+			{
+				html += "<tr><td>" + HttpUtility.HtmlEncode(ex.Message) + "</td></tr>";
+			}
 			finally
 			{
 				dlls.sys.CDatabase.Connect.Close();

@@ -5,7 +5,9 @@
 void Page_Load(object sender, EventArgs e)
 {
 	dlls.sys.CDatabase.OpenConnect();
-	Margin1.Show(Convert.ToInt32(Request.QueryString["margin_id"]));
+	int id;
+	Int32.TryParse(Request.QueryString["margin_id"], out id);
+	Margin1.Show(id);
 }
 </script>
 <html>

@@ -31,12 +31,13 @@ namespace velbero.Module
 					lblPosition.Text = " >> 用户登陆";
 					break;
 				default:
+					int iID;
 					string strMargin = Request.QueryString["margin_id"];
-					if(strMargin != null)
-						lblPosition.Text = GetMarginPosition(Convert.ToInt32(strMargin));
+					if(strMargin != null && Int32.TryParse(strMargin,out iID))
+						lblPosition.Text = GetMarginPosition(iID);
 					string strTopic = Request.QueryString["topic_id"];
-					if(strTopic != null)
-						lblPosition.Text += GetTopicPosition(Convert.ToInt32(strTopic));
+					if(strTopic != null && Int32.TryParse(strTopic,out iID))
+						lblPosition.Text += GetTopicPosition(iID);
 					break;
 			}
 				
