@@ -35,12 +35,11 @@ Public Class Frmmain
         Dim ol As New FrmLogin
         Dim i As Int16
         i = 1
-        i = 1
         ' Fills the list from "add1" upward, stopping at the first key whose lookup throws or
         ' after "add10"; i is then the next free key for a new address.
         Do
             Try
-                ol.Comadds.Items.Add(CType(oSet.Items("add" & CStr(i)), Object))
+                ol.Comadds.Items.Add(oSet.Items("add" & CStr(i)))
             Catch ex As Exception
                 Exit Do
             End Try
@@ -52,8 +51,8 @@ Public Class Frmmain
             Try
                 ' The address is stored before the category list is fetched, so it is kept even if
                 ' that fetch fails.
-                myadd.Url = CType(ol.Comadds.Text, String)
-                oSet.Items("add") = (ol.Comadds.Text)
+                myadd.Url = ol.Comadds.Text
+                oSet.Items("add") = ol.Comadds.Text
                 If i <= 10 And Not ol.Comadds.Items.Contains(ol.Comadds.Text) Then oSet.Items("add" & CStr(i)) = ol.Comadds.Text
                 ' The first table must have "class" and "classID" columns, or the binding below
                 ' fails.
@@ -129,40 +128,37 @@ Public Class Frmmain
 
     End Sub
 
-    ''' <summary>
-    ''' Runs on double-click, despite its name.
-    ''' </summary>
-    Private Sub Textabout_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Textabout.DoubleClick
+    Private Sub Textabout_DoubleClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Textabout.DoubleClick
         Textabout.SelectAll()
     End Sub
-    Private Sub Textcontent_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Textcontent.DoubleClick
+    Private Sub Textcontent_DoubleClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Textcontent.DoubleClick
         Textcontent.SelectAll()
     End Sub
 
-    Private Sub Textimgadd_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Textimgadd.DoubleClick
+    Private Sub Textimgadd_DoubleClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Textimgadd.DoubleClick
         Textimgadd.SelectAll()
     End Sub
-    Private Sub Textjj_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Textjj.DoubleClick
+    Private Sub Textjj_DoubleClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Textjj.DoubleClick
         Textjj.SelectAll()
     End Sub
 
-    Private Sub Textly_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Textly.DoubleClick
+    Private Sub Textly_DoubleClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Textly.DoubleClick
         Textly.SelectAll()
     End Sub
-    Private Sub Textnewstitle_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Textnewstitle.DoubleClick
+    Private Sub Textnewstitle_DoubleClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Textnewstitle.DoubleClick
         Textnewstitle.SelectAll()
     End Sub
-    Private Sub Textoutlink_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Textoutlink.DoubleClick
+    Private Sub Textoutlink_DoubleClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Textoutlink.DoubleClick
         Textoutlink.SelectAll()
     End Sub
 
-    Private Sub Textpwd_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Textpwd.DoubleClick
+    Private Sub Textpwd_DoubleClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Textpwd.DoubleClick
         Textpwd.SelectAll()
     End Sub
-    Private Sub Textuser_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Textuser.DoubleClick
+    Private Sub Textuser_DoubleClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Textuser.DoubleClick
         Textuser.SelectAll()
     End Sub
-    Private Sub Textzz_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Textzz.DoubleClick
+    Private Sub Textzz_DoubleClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Textzz.DoubleClick
         Textzz.SelectAll()
     End Sub
     '拖动离开时全选
@@ -176,27 +172,27 @@ Public Class Frmmain
     Private Sub Textimgadd_DragLeave(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Textimgadd.DragLeave
         Textimgadd.SelectAll()
     End Sub
-    Private Sub Textjj_Click2(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Textjj.DragLeave
+    Private Sub Textjj_DragLeave(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Textjj.DragLeave
         Textjj.SelectAll()
     End Sub
 
-    Private Sub Textly_Click2(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Textly.DragLeave
+    Private Sub Textly_DragLeave(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Textly.DragLeave
         Textly.SelectAll()
     End Sub
-    Private Sub Textnewstitle_Click2(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Textnewstitle.DragLeave
+    Private Sub Textnewstitle_DragLeave(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Textnewstitle.DragLeave
         Textnewstitle.SelectAll()
     End Sub
-    Private Sub Textoutlink_Click2(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Textoutlink.DragLeave
+    Private Sub Textoutlink_DragLeave(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Textoutlink.DragLeave
         Textoutlink.SelectAll()
     End Sub
 
-    Private Sub Textpwd_Click2(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Textpwd.DragLeave
+    Private Sub Textpwd_DragLeave(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Textpwd.DragLeave
         Textpwd.SelectAll()
     End Sub
-    Private Sub Textuser_Click2(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Textuser.DragLeave
+    Private Sub Textuser_DragLeave(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Textuser.DragLeave
         Textuser.SelectAll()
     End Sub
-    Private Sub Textzz_Click2(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Textzz.DragLeave
+    Private Sub Textzz_DragLeave(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Textzz.DragLeave
         Textzz.SelectAll()
     End Sub
 
