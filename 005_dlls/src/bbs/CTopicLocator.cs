@@ -188,7 +188,7 @@ namespace dlls.bbs
 				{
 					if (strID.Trim() == "")
 						continue;
-					odda.SelectCommand.Parameters.Add(new OleDbParameter("?", (object)int.Parse(strID.Trim())));
+					odda.SelectCommand.Parameters.Add(new OleDbParameter("?", int.Parse(strID.Trim())));
 				}
 				odda.Fill(ds, intBegin, perPage, "Topic");
 				rtn = ds.Tables["Topic"];

@@ -45,7 +45,7 @@ namespace dlls.sys
                     SysMemory.oset["sitenum"] = 1;
                     SysMemory.oset["sitenum"] = int.Parse(SysMemory.oset["sitenum"].ToString()) + 1;
                     OnUser.AddonlineRow(curUrl, "", iPos, bc.Platform.ToString(), 
-                                        (double)int.Parse(SysMemory.oset["sitenum"].ToString()), 
+                                        int.Parse(SysMemory.oset["sitenum"].ToString()), 
                                         HttpContext.Current.Request.ServerVariables["Remote_Addr"], 
                                         DateTime.Now ,DateTime.Now,stats,"来宾",0,0,usr.ID,usr.Name);
                     return int.Parse(SysMemory.oset["sitenum"].ToString()); 

@@ -95,7 +95,7 @@ namespace dlls.sys
                 }
 			    OleDbDataReader rd=cmd.ExecuteReader();
 			
-                if(rd.Read() && Encrypt.MD5(password).ToUpper()==((string)rd.GetString(0)).Trim())
+                if(rd.Read() && Encrypt.MD5(password).ToUpper()==rd.GetString(0).Trim())
                 {
                     usr.ID=rd.GetInt32(1);
                     usr.Name=rd.GetString(2);

@@ -221,7 +221,7 @@ namespace dlls.sys
 			if(isString)
 			{
 				sb2.Append("'");
-				sb2.Append(Value.ToString ().Replace("'","''"));
+				sb2.Append(Value.Replace("'","''"));
 				sb2.Append("'");
 			}
 			else
