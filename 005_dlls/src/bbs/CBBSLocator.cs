@@ -23,7 +23,7 @@ namespace dlls.bbs
 			scb.AddStr("[Body]", bbs.Content);
 			scb.AddStr("[UserName]", bbs.UserName);
 			scb.AddStr("DateAndTime", bbs.PostDate);
-			scb.AddStr("[ip]", HttpContext.Current.Request.UserHostAddress.ToString());
+			scb.AddStr("[ip]", HttpContext.Current.Request.UserHostAddress);
 			this.ExecuteNonQuery(scb.SqlString);
 
 			return this.GetCurrentIndentity();
@@ -56,8 +56,8 @@ namespace dlls.bbs
 				OleDbDataAdapter odda = new OleDbDataAdapter(strSql, CDatabase.conn);
 				odda.Fill(ret, intbegin, perPage, "bbs");
 
-				CUserLocator hlct = new CUserLocator();
-				hlct.FillFromIDs(ret, "usr", CDatabase.GetIntFieldValueString(ret.Tables["bbs"], "postuserid"));
+				CUserLocator uLoc = new CUserLocator();
+				uLoc.FillFromIDs(ret, "usr", CDatabase.GetIntFieldValueString(ret.Tables["bbs"], "postuserid"));
 
 				COnlineLocator ocl = new COnlineLocator();
 				ocl.SetOnlineStat(ret, "usr", "ID", "isOnline");
@@ -197,15 +197,13 @@ namespace dlls.bbs
 		public int GetMaxBBSIDFromTopic(int topicID)
 		{
 			string strSql = string.Format("select max([id]) from {0} where topic_id={1}", this.MasterTable, topicID);
-			object obj = ExecuteScalar(strSql);
-			return Convert.ToInt32(obj);
+			return Convert.ToInt32(ExecuteScalar(strSql));
 		}
 
 		public int GetCountFromTopic(int topic_id)
 		{
 			string strSql = string.Format("select count(*) from {0} where topic_id={1}", MasterTable, topic_id);
-			object obj = ExecuteScalar(strSql);
-			return Convert.ToInt32(obj);
+			return Convert.ToInt32(ExecuteScalar(strSql));
 		}
 
 		public string GetContent(int iID)

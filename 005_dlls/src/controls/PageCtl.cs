@@ -174,7 +174,7 @@ namespace dlls.controls
 		{
 			get
 			{
-				string mainText=@"
+				return @"
 <TABLE cellSpacing=1 cellPadding=4 width=95% align=center class=""tdbg-dark"">
   <TBODY>
   <TR>
@@ -186,7 +186,6 @@ namespace dlls.controls
   </TBODY>
 </TABLE>
 ";
-				return mainText;
 			}
 		}
 
