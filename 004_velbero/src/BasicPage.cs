@@ -15,7 +15,7 @@ namespace velbero
         {
             get
             {
-                return (System.Data.DataRow)dlls.sys.Global.getstyle(Convert.ToInt32(Session["style"]));
+                return dlls.sys.Global.getstyle(Convert.ToInt32(Session["style"]));
             }
         }
     }

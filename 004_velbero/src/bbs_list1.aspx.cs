@@ -136,7 +136,7 @@ function loadChildBBS(topic_id){
 				Response.Write("</td> <td>");
 				Response.Write("<a href=bbs_disp.aspx?boardid=" + dr.Reader["boardid"].ToString());
 				Response.Write("&id=");
-				Response.Write(lastpost[1].ToString());
+				Response.Write(lastpost[1]);
 				Response.Write("&page=1>");
 				Response.Write(Server.HtmlEncode(dr.Reader["Title"].ToString()));
 				Response.Write("</a>");
@@ -147,7 +147,7 @@ function loadChildBBS(topic_id){
 				Response.Write("</td> <td align=center>");
 				Response.Write(dr.Reader["hits"].ToString());
 				Response.Write("</td><td>");
-				Response.Write(lastpost[2].ToString() + " | " + Server.HtmlEncode(lastpost[0].ToString()));
+				Response.Write(lastpost[2] + " | " + Server.HtmlEncode(lastpost[0]));
 				Response.Write("</td></tr>");
 			}
 			dr.ReaderClose();

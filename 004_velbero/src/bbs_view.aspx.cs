@@ -175,8 +175,7 @@ SetUpdate();
 
 		public string ToHTML(string strUBB) 
 		{
-			string str = dlls.sys.UBB.UBB2HTML(dlls.sys.UBB.Text2HTML(strUBB),3);
-			return str;
+			return dlls.sys.UBB.UBB2HTML(dlls.sys.UBB.Text2HTML(strUBB),3);
 		}
 
 		//显示图片的等级

@@ -151,7 +151,7 @@ namespace velbero
 			if (isString)
 			{
 				sb2.Append("'");
-				sb2.Append(Value.ToString().Replace("'", "''"));
+				sb2.Append(Value.Replace("'", "''"));
 				sb2.Append("'");
 			}
 			else

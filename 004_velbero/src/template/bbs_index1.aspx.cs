@@ -40,18 +40,18 @@ namespace velbero.template
 					Response.Write(appsettings.sysdata.Items["board3"].ToString());
 					Response.Write("<img src=pic/forum_nonews.gif>");
 					Response.Write(appsettings.sysdata.Items["board4"].ToString());
-					Response.Write(Server.HtmlEncode(lastpost[3].ToString()));
+					Response.Write(Server.HtmlEncode(lastpost[3]));
 					Response.Write(appsettings.sysdata.Items["board5"].ToString());
-					Response.Write(Server.HtmlEncode(lastpost[0].ToString()));
+					Response.Write(Server.HtmlEncode(lastpost[0]));
 					Response.Write(appsettings.sysdata.Items["board6"].ToString());
-					Response.Write(lastpost[2].ToString());
+					Response.Write(lastpost[2]);
 					Response.Write(appsettings.sysdata.Items["board7"].ToString());
 					Response.Write(row["readme"]);
 					Response.Write(appsettings.sysdata.Items["board8"].ToString());
         
 					foreach(string t in master)
 					{
-						Response.Write(t.ToString());
+						Response.Write(t);
 						Response.Write(" ");
 					}       
 					Response.Write(appsettings.sysdata.Items["board9"].ToString());
