@@ -13,7 +13,7 @@ namespace velbero.template
 	{
 		protected System.Web.UI.WebControls.DataList dlAll;
 
-		private int boardid = 0;
+		private int itemIndex = 0;
 
 		private void Page_Load(object sender, System.EventArgs e)
 		{
@@ -23,7 +23,7 @@ namespace velbero.template
 		{     
 			foreach( DataRow row in appsettings.boardlist.objDataSet.Tables[0].Rows)
 			{
-				if( row["ParentID"].ToString() == dlAll.DataKeys[boardid].ToString() )
+				if( row["ParentID"].ToString() == dlAll.DataKeys[itemIndex].ToString() )
 				{
 					//处理最后发表信息
 					string[] lastpost = row["LastPost"].ToString().Split('$');
@@ -64,7 +64,7 @@ namespace velbero.template
 					Response.Write(appsettings.sysdata.Items["board10"].ToString());
 				}
 			}	
-			boardid++;
+			itemIndex++;
 		}
      
 		public void bindall(DataList dl) 
