@@ -348,7 +348,7 @@ Module bl
         daohang.Append(alls)
         daohang.Append("个记录</div></td><td width=50%><div align=right>")
 
-        If nowpage = 0 Or nowpage = 0 Then
+        If nowpage = 0 Then
             daohang.Append("首页 ")
             daohang.Append("上一页")
         Else
@@ -401,7 +401,7 @@ Module bl
         daohangstr.Append(alls)
         daohangstr.Append("个记录</div></td><td width=50%><div align=right>")
 
-        If nowpage = 0 Or nowpage = 0 Then
+        If nowpage = 0 Then
             daohangstr.Append("首页 ")
             daohangstr.Append("上一页")
         Else

@@ -133,7 +133,6 @@ Public Class show
         Try
             Dim mactNext As MatchCollection = patrnNext.Matches(count)
 
-            If page = 0 Then page = 0
             If mactNext.Count = 0 Then
                 Return count
             End If
