@@ -100,17 +100,17 @@ Public Class admin_classlist
     Private Sub Datashow_DeleteCommand(ByVal source As Object, ByVal e As System.Web.UI.WebControls.DataGridCommandEventArgs) Handles Datashow.DeleteCommand
         ' The first cell's second control is the ID label. The control order follows the column
         ' template.
-        Dim myLabel As System.Web.UI.WebControls.Label = CType(CType(e.Item, System.Web.UI.WebControls.TableRow).Cells(0).Controls(1), System.Web.UI.WebControls.Label) 'Label型
+        Dim myLabel As System.Web.UI.WebControls.Label = CType(e.Item.Cells(0).Controls(1), System.Web.UI.WebControls.Label) 'Label型
         Dim classID As String = myLabel.Text
         Response.Write(classID)
 
         ' OleDb binds ? placeholders by position; parameter names are ignored.
-        Dim myCategory = "DELETE FROM Aclass WHERE classID=?" '删除一行班级
+        Dim sql = "DELETE FROM Aclass WHERE classID=?" '删除一行班级
 
         Try
             mydata.GetObjconn.Open()
 
-            Dim mydelcmd As New OleDbCommand(myCategory, mydata.GetObjconn)  '声明一个Command
+            Dim mydelcmd As New OleDbCommand(sql, mydata.GetObjconn)  '声明一个Command
             mydelcmd.Parameters.AddWithValue("@classID", classID)
             mydelcmd.ExecuteNonQuery()
             mydata.GetObjconn.Close()
@@ -138,37 +138,37 @@ Public Class admin_classlist
     Private Sub Datashow_UpdateCommand(ByVal source As Object, ByVal e As System.Web.UI.WebControls.DataGridCommandEventArgs) Handles Datashow.UpdateCommand
         ' Cells map to columns as follows: 0 is classID, 1 is orderID, 2 is class, 3 is parentID
         ' and 4 is cUrl. Cells 2 and 4 hold their TextBox at index 0, the others at index 1.
-        Dim myTextBox As System.Web.UI.WebControls.TextBox = CType(CType(e.Item, System.Web.UI.WebControls.TableRow).Cells(0).Controls(1), System.Web.UI.WebControls.TextBox) 'TextBox
+        Dim myTextBox As System.Web.UI.WebControls.TextBox = CType(e.Item.Cells(0).Controls(1), System.Web.UI.WebControls.TextBox) 'TextBox
         Dim classID As String = myTextBox.Text
-        myTextBox = CType(CType(e.Item, System.Web.UI.WebControls.TableRow).Cells(1).Controls(1), System.Web.UI.WebControls.TextBox) 'TextBox
-        Dim Name As String = myTextBox.Text
-        myTextBox = CType(CType(e.Item, System.Web.UI.WebControls.TableRow).Cells(2).Controls(0), System.Web.UI.WebControls.TextBox) 'TextBox
-        Dim publisher As String = myTextBox.Text.Replace("&nbsp;&nbsp;&nbsp;&nbsp;├", "")
-        myTextBox = CType(CType(e.Item, System.Web.UI.WebControls.TableRow).Cells(4).Controls(0), System.Web.UI.WebControls.TextBox) 'TextBox
-        Dim chinesename As String = myTextBox.Text
-        myTextBox = CType(CType(e.Item, System.Web.UI.WebControls.TableRow).Cells(3).Controls(1), System.Web.UI.WebControls.TextBox) 'TextBox
-        Dim englishname As String = myTextBox.Text
+        myTextBox = CType(e.Item.Cells(1).Controls(1), System.Web.UI.WebControls.TextBox) 'TextBox
+        Dim orderID As String = myTextBox.Text
+        myTextBox = CType(e.Item.Cells(2).Controls(0), System.Web.UI.WebControls.TextBox) 'TextBox
+        Dim className As String = myTextBox.Text.Replace("&nbsp;&nbsp;&nbsp;&nbsp;├", "")
+        myTextBox = CType(e.Item.Cells(4).Controls(0), System.Web.UI.WebControls.TextBox) 'TextBox
+        Dim cUrl As String = myTextBox.Text
+        myTextBox = CType(e.Item.Cells(3).Controls(1), System.Web.UI.WebControls.TextBox) 'TextBox
+        Dim parentID As String = myTextBox.Text
 
-        Dim myCheckbox As CheckBox = CType(CType(e.Item, System.Web.UI.WebControls.TableRow).Cells(5).Controls(1), System.Web.UI.WebControls.CheckBox)
+        Dim myCheckbox As CheckBox = CType(e.Item.Cells(5).Controls(1), System.Web.UI.WebControls.CheckBox)
         Dim cinbar = myCheckbox.Checked
-        myCheckbox = CType(CType(e.Item, System.Web.UI.WebControls.TableRow).Cells(6).Controls(1), System.Web.UI.WebControls.CheckBox)
+        myCheckbox = CType(e.Item.Cells(6).Controls(1), System.Web.UI.WebControls.CheckBox)
         Dim cInNav = myCheckbox.Checked
         '将表更新写入数据库
         Try
             Dim Mymydata As New Zendanex.DataRead(True)
             ' The flags are written into the SQL itself. CInt(True) is -1 and CInt(False) is 0.
-            Dim myCategory = "UPDATE Aclass SET " & _
+            Dim sql = "UPDATE Aclass SET " & _
             "orderID=?,class=?" & _
                 ",parentID=?,cInBar=" & CInt(cinbar) & ",cInNav=" & CInt(cInNav) & ",cUrl=? " & _
             "WHERE classID=?"
 
             Mymydata.GetObjconn.Open()
-            Dim mycmd As New OleDbCommand(myCategory, Mymydata.GetObjconn)  '声明一个Command
+            Dim mycmd As New OleDbCommand(sql, Mymydata.GetObjconn)  '声明一个Command
             ' These are added in placeholder order: orderID, class, parentID, cUrl, classID.
-            mycmd.Parameters.AddWithValue("@orderID", Name)
-            mycmd.Parameters.AddWithValue("@class", publisher)
-            mycmd.Parameters.AddWithValue("@parentID", englishname)
-            mycmd.Parameters.AddWithValue("@cUrl", chinesename)
+            mycmd.Parameters.AddWithValue("@orderID", orderID)
+            mycmd.Parameters.AddWithValue("@class", className)
+            mycmd.Parameters.AddWithValue("@parentID", parentID)
+            mycmd.Parameters.AddWithValue("@cUrl", cUrl)
             mycmd.Parameters.AddWithValue("@classID", classID)
             mycmd.ExecuteNonQuery()
             Mymydata.GetObjconn.Close()
