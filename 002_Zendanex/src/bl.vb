@@ -582,8 +582,8 @@ endhere:
         Dim Rows As DataRow
         Dim rowclass As DataRow
 
-        Dim depth As Object = 0
-        Dim ab As Boolean = False
+        Dim menuindex As Object = 0
+        Dim haschild As Boolean = False
 
         Dim child As New Text.StringBuilder
 
@@ -593,19 +593,19 @@ endhere:
                     rowclass = Nothing
                     For Each rowclass In alltable.Rows
                         If rowclass("parentID") = Rows("classID") Then
-                            ab = True
+                            haschild = True
                             Exit For
                         End If
                     Next
-                    If ab = True Then
+                    If haschild = True Then
                         child.Append("<a href=")
                         child.Append(Rows("cUrl"))
                         child.Append(" class='navlink'  onmouseover=showmenu(event,")
-                        child.Append(depth)
+                        child.Append(menuindex)
                         child.Append(",1,false) onmouseout=delayhidemenu() >")
                         child.Append(Rows("class"))
                         child.Append("</a> <img src=style/news/navbar_Separator.gif align=absmiddle> ")
-                        depth += 1
+                        menuindex += 1
                     Else
                         child.Append("<a href=")
                         child.Append(Rows("cUrl"))
@@ -613,26 +613,26 @@ endhere:
                         child.Append(Rows("class"))
                         child.Append("</a> <img src=style/news/navbar_Separator.gif align=absmiddle> ")
                     End If
-                    ab = False
+                    haschild = False
                 Else
                     rowclass = Nothing
                     For Each rowclass In alltable.Rows
                         If rowclass("parentID") = Rows("classID") Then
-                            ab = True
+                            haschild = True
                             Exit For
                         End If
                     Next
-                    If ab = True Then
+                    If haschild = True Then
                         child.Append("<a href=")
                         child.Append(Rows("ccurl"))
                         child.Append("?cid=")
                         child.Append(Rows("classid"))
                         child.Append(" class='navlink'  onmouseover=showmenu(event,")
-                        child.Append(depth)
+                        child.Append(menuindex)
                         child.Append(",1,false) onmouseout=delayhidemenu() >")
                         child.Append(Rows("class"))
                         child.Append("</a> <img src=style/news/navbar_Separator.gif align=absmiddle> ")
-                        depth += 1
+                        menuindex += 1
                     Else
                         child.Append("<a href=")
                         child.Append(Rows("ccurl"))
@@ -642,7 +642,7 @@ endhere:
                         child.Append(Rows("class"))
                         child.Append("</a> <img src=style/news/navbar_Separator.gif align=absmiddle> ")
                     End If
-                    ab = False
+                    haschild = False
 
                 End If
            
@@ -919,23 +919,23 @@ endhere:
         tbc = Subset.Getsetset.Tables("article")
         row2 = Nothing
         str = New StringBuilder("<table align=center width=100% border=0 cellpadding=0 cellspacing=0>")
-        Dim str1 As New StringBuilder("<table align=center width=100% >")
+        Dim imgstr As New StringBuilder("<table align=center width=100% >")
         For Each row2 In tbc.Rows
             If row2("imgNews") = True And nows < 2 Then '图片
                 nows += 1
-                str1.Append("<tr><td valign=top><a")
-                str1.Append(oSet.Items("blank"))
-                str1.Append(" href=show.aspx?cid=")
-                str1.Append(row2("classid"))
-                str1.Append("&id=")
-                str1.Append(row2("articleid"))
-                str1.Append("><img border=0 src=")
-                str1.Append(row2("titleimg"))
-                str1.Append("  align=left>")
-                str1.Append(SetShowNum(row2("title"), 16))
-                str1.Append("<br>")
-                str1.Append(SetShowNum(row2("summary"), 30))
-                str1.Append("</a></td></tr>")
+                imgstr.Append("<tr><td valign=top><a")
+                imgstr.Append(oSet.Items("blank"))
+                imgstr.Append(" href=show.aspx?cid=")
+                imgstr.Append(row2("classid"))
+                imgstr.Append("&id=")
+                imgstr.Append(row2("articleid"))
+                imgstr.Append("><img border=0 src=")
+                imgstr.Append(row2("titleimg"))
+                imgstr.Append("  align=left>")
+                imgstr.Append(SetShowNum(row2("title"), 16))
+                imgstr.Append("<br>")
+                imgstr.Append(SetShowNum(row2("summary"), 30))
+                imgstr.Append("</a></td></tr>")
             Else
                 str.Append("<tr><td height=10><img align=middle src=")
                 str.Append(getstyle(0).Item("PicBullet"))
@@ -956,9 +956,9 @@ endhere:
                 str.Append("</a></td></tr>")
             End If
         Next
-        str1.Append("</table>")
+        imgstr.Append("</table>")
         str.Append("</table>")
-        topimgnews = str1.ToString
+        topimgnews = imgstr.ToString
         topnews = str.ToString
 
         '图片系列集大类表
