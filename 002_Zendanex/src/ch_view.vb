@@ -38,25 +38,25 @@ Public Class search
         ' Mode 1 selects over articles. The row count of this set is the total number of hits, and
         ' its rows mark where each page starts.
         Dim fypagec As DataSet = bl.FyPageC(1, Request.QueryString("where"), Request.QueryString("keyword"))
-        Dim pages, pagesize, itemcounts As Integer
+        Dim nowpage, pagesize, itemcounts As Integer
         itemcounts = fypagec.Tables(0).Rows.Count()
         pagesize = bl.oSet.Items("downpagesize") * 2
         ' Val of a missing or non-numeric page parameter gives 0, which is the first page.
-        pages = Val(Request.QueryString("page"))
-        Dim first As Integer
+        nowpage = Val(Request.QueryString("page"))
+        Dim pagecount As Integer
         ' Page count for the pager, e.g. 45 hits at a page size of 20 gives 45 \ 20 + 1 = 3 pages,
         ' and 40 hits gives 2.
         If itemcounts Mod pagesize = 0 Then
-            first = itemcounts / pagesize
+            pagecount = itemcounts / pagesize
         Else
-            first = itemcounts \ pagesize + 1
+            pagecount = itemcounts \ pagesize + 1
         End If
         Dim id As Integer
         Try
             ' First column of the row that opens the requested page, e.g. page 2 of size 20 reads
             ' row 40. The query below takes ids at or below it in descending order, so this set
             ' must use the same order.
-            id = fypagec.Tables(0).Rows(pages * pagesize).Item(0)
+            id = fypagec.Tables(0).Rows(nowpage * pagesize).Item(0)
         Catch
             ' A page past the last row, or no hits, leaves the list unbound and dh empty.
             Exit Sub
@@ -71,7 +71,7 @@ Public Class search
         sset.Setset()
         Slist.DataSource = sset.Getsetset
         Slist.DataBind()
-        dh = bl.daohangC(itemcounts, pages, first, pagesize, Request.QueryString("where"), Request.QueryString("keyword"))
+        dh = bl.daohangC(itemcounts, nowpage, pagecount, pagesize, Request.QueryString("where"), Request.QueryString("keyword"))
     End Sub
     Sub SearchBar()
         Response.Write(bl.searchbarstr)
@@ -116,19 +116,19 @@ Public Class softsearch
         If Request.QueryString("where") Is Nothing Then Exit Sub
         ' Mode 2 selects over downloads. Paging works as in search.
         Dim fypagec As DataSet = bl.FyPageC(2, Request.QueryString("where"), Request.QueryString("keyword"))
-        Dim pages, pagesize, itemcounts As Integer
+        Dim nowpage, pagesize, itemcounts As Integer
         itemcounts = fypagec.Tables(0).Rows.Count()
         pagesize = bl.oSet.Items("downpagesize") * 2
-        pages = Val(Request.QueryString("page"))
-        Dim first As Integer
+        nowpage = Val(Request.QueryString("page"))
+        Dim pagecount As Integer
         If itemcounts Mod pagesize = 0 Then
-            first = itemcounts / pagesize
+            pagecount = itemcounts / pagesize
         Else
-            first = itemcounts \ pagesize + 1
+            pagecount = itemcounts \ pagesize + 1
         End If
         Dim id As Integer
         Try
-            id = fypagec.Tables(0).Rows(pages * pagesize).Item(0)
+            id = fypagec.Tables(0).Rows(nowpage * pagesize).Item(0)
         Catch
             Exit Sub
         End Try
@@ -139,7 +139,7 @@ Public Class softsearch
         sset.Setset()
         Slist.DataSource = sset.Getsetset
         Slist.DataBind()
-        dh = bl.daohangC(itemcounts, pages, first, pagesize, Request.QueryString("where"), Request.QueryString("keyword"))
+        dh = bl.daohangC(itemcounts, nowpage, pagecount, pagesize, Request.QueryString("where"), Request.QueryString("keyword"))
     End Sub
 
     Sub toolbar()
