@@ -125,16 +125,16 @@ Public Class show
     ''' <summary>
     ''' 文章分页函数
     ''' </summary>
-    ''' <param name="count">待分页的文本</param>
-    Function Fpage(ByVal count As String) As String
+    ''' <param name="content">待分页的文本</param>
+    Function Fpage(ByVal content As String) As String
         Dim npages As Integer
         Dim page As Integer = Request.QueryString("page")
         Dim patrnNext As Regex = New Regex("(\[)Zendanex_Page(\])")
         Try
-            Dim mactNext As MatchCollection = patrnNext.Matches(count)
+            Dim mactNext As MatchCollection = patrnNext.Matches(content)
 
             If mactNext.Count = 0 Then
-                Return count
+                Return content
             End If
 
             Dim reHREF As New StringBuilder("<p align=center>")
@@ -164,17 +164,17 @@ Public Class show
             Labpage.Text = reHREF.ToString()
 
             If page = 0 Then
-                Return count.Substring(0, mactNext(0).Index)
+                Return content.Substring(0, mactNext(0).Index)
 
             Else
                 If page = mactNext.Count Then
-                    Return count.Substring(mactNext(mactNext.Count - 1).Index + mactNext(mactNext.Count - 1).Length)
+                    Return content.Substring(mactNext(mactNext.Count - 1).Index + mactNext(mactNext.Count - 1).Length)
                 Else
-                    Return count.Substring(mactNext(page - 1).Index + mactNext(page - 1).Length, mactNext(page).Index - (mactNext(page - 1).Index + mactNext(page - 1).Length))
+                    Return content.Substring(mactNext(page - 1).Index + mactNext(page - 1).Length, mactNext(page).Index - (mactNext(page - 1).Index + mactNext(page - 1).Length))
                 End If
             End If
         Catch ex As Exception
-            Return count
+            Return content
         End Try
     End Function
 
