@@ -62,7 +62,7 @@ Public Class RegSys
     Private Sub DownImg()
         Dim results As MatchCollection
         Dim results_cmp As String
-        Dim url As System.Net.WebClient = New System.Net.WebClient '新建下载连接
+        Dim client As System.Net.WebClient = New System.Net.WebClient '新建下载连接
         m_results = New Hashtable(10)
         m_snow = New Hashtable(10)
 
@@ -87,7 +87,7 @@ Public Class RegSys
                 ' Only pictures on web servers outside this machine and its network are fetched.
                 If Not IsOutside(m_results("t" & i)) Then Continue For
                 Try
-                    url.DownloadFile(m_results("t" & i), AppDomain.CurrentDomain.BaseDirectory & m_snow("t" & i))
+                    client.DownloadFile(m_results("t" & i), AppDomain.CurrentDomain.BaseDirectory & m_snow("t" & i))
                 Catch err As Exception
                     Continue For
                 End Try
