@@ -31,16 +31,16 @@ Public Class admin_verifyimg
         Dim i As Short
         Dim rng As New System.Security.Cryptography.RNGCryptoServiceProvider
         Dim buf(0) As Byte
-        Dim j As String
-        Dim s(Length) As Short
+        Dim code As String
+        Dim digits(Length) As Short
         For i = 0 To Length - 1
             Do
                 rng.GetBytes(buf)
             Loop While buf(0) >= 250
-            s(i) = buf(0) Mod 10
-            j &= s(i).ToString
+            digits(i) = buf(0) Mod 10
+            code &= digits(i).ToString
         Next
-        Session("verify") = j
+        Session("verify") = code
         Dim txt As String
         Dim lineStr As String = vbLf, counter_height As Short = 10
         Dim counter_width As Short = Length * 8
@@ -49,7 +49,7 @@ Public Class admin_verifyimg
         txt &= "static unsigned char counter_bits[]={" & lineStr
         For i = 0 To 9
             For ii As Integer = 0 To Length - 1
-                txt &= (a(s(ii), i)) & ","
+                txt &= (a(digits(ii), i)) & ","
             Next ii
         Next i
 
