@@ -182,18 +182,18 @@ br1:
     End Sub
 
     Public Sub downkey()
-        Dim konw As New DataRead(True)
-        konw.ReaderSql = "SELECT sname,sid FROM download WHERE skey = '" & Replace(softinfo("skey") & "", "'", "''") & "' AND sid<>" & softinfo("sid") & " ORDER BY sid DESC"
-        konw.ReaderOpen()
-        While konw.GetReader.Read
+        Dim related As New DataRead(True)
+        related.ReaderSql = "SELECT sname,sid FROM download WHERE skey = '" & Replace(softinfo("skey") & "", "'", "''") & "' AND sid<>" & softinfo("sid") & " ORDER BY sid DESC"
+        related.ReaderOpen()
+        While related.GetReader.Read
             Response.Write("<a href=downshow.aspx?id=")
-            Response.Write(konw.GetReader("sid"))
+            Response.Write(related.GetReader("sid"))
             Response.Write(">")
-            Response.Write(konw.GetReader("sname"))
+            Response.Write(related.GetReader("sname"))
             Response.Write("</a><br>")
         End While
-        konw.ReaderClose()
-        konw.Disponse(True)
+        related.ReaderClose()
+        related.Disponse(True)
     End Sub
 
 End Class
