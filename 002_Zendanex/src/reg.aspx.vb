@@ -112,8 +112,7 @@ Public Class reg
         End If
 
         '操作成功,mycount加1
-        Dim h As hashtable = myConst
-        h("hy") = h("hy") + 1
+        myConst("hy") = myConst("hy") + 1
         Response.Redirect("Regok.aspx")
     End Sub
 
