@@ -135,7 +135,7 @@ Public Class admin_classadd
             mycomm.Parameters.AddWithValue("@newsAd", NewsAd.Text)
             mycomm.Parameters.AddWithValue("@headAd", HeadAd.Text)
             mycomm.Parameters.AddWithValue("@logo", logo.Text)
-            mycomm.Parameters.AddWithValue("@pPath", classid.SelectedItem.Value.ToString)
+            mycomm.Parameters.AddWithValue("@pPath", classid.SelectedItem.Value)
             mycomm.Parameters.AddWithValue("@cUrl", Me.cUrl.Text)
             mycomm.Parameters.AddWithValue("@typeid", typeid.SelectedItem.Value)
             mycomm.ExecuteNonQuery()
