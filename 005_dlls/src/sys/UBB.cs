@@ -59,7 +59,7 @@ namespace dlls.sys
 			t = Regex.Replace(t, @"(document.cookie)", @"documents&#46cookie", RegexOptions.IgnoreCase);
 			t = Regex.Replace(t, @"(vbscript:)", @"&#118bscript:", RegexOptions.IgnoreCase);
 			t = Regex.Replace(t, @"(vbs:)", @"&#118bs:", RegexOptions.IgnoreCase);
-			t = Regex.Replace(t, @"(on(mouse|exit|error|click|key))", @"&#111n$2", RegexOptions.IgnoreCase);
+			t = Regex.Replace(t, @"\bon(\w+\s*=)", @"&#111n$1", RegexOptions.IgnoreCase);
 			return t;
 		}
 
